@@ -1,0 +1,772 @@
+Imports clsCommDB
+Imports clsCommDB.mclsCommDB
+Imports FrmPassWard
+Imports System.Data.OracleClient
+
+Imports cls共通処理
+Imports NnsTextBox.NnsTextBox
+Imports System.Drawing
+Imports System.ComponentModel
+
+Imports GrapeCity.Win.ElTabelle
+Imports clsSNAME
+Imports frmDENP_GET
+Imports cntFkeyPanel.cntFkeyPanel
+Imports cntFkeyPanel86.cntFkeyPanel
+Imports cntHaedPanel.cntHeadPanel
+Imports cntHaedPanel86.cntHeadPanel
+
+Imports System.Xml
+Imports System.Xml.Serialization
+Imports System.IO
+Imports System.Text
+
+Partial Public Class frmYA0209
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows フォーム デザイナで生成されたコード "
+    Public Sub New()
+        MyBase.New()
+
+        ' この呼び出しは、Windows フォーム デザイナで必要です。
+        InitializeComponent()
+        'Windows XP、Window2008,Vista,7のケース対応
+        If 0 < My.Computer.Info.OSFullName.IndexOf("Vista") Or _
+           0 < My.Computer.Info.OSFullName.IndexOf("2008") Or _
+           0 < My.Computer.Info.OSFullName.IndexOf("7") Then
+            cboKUBUN.FlatStyle = FlatStyle.Popup
+        End If
+        ' InitializeComponent() 呼び出しの後で初期化を追加します。
+
+    End Sub
+
+  Public Sub New(ByVal strArg As String)
+    Me.New()
+
+  End Sub
+
+    Public Sub New(ByVal objCommDB As mclsCommDB)
+        Me.New()
+
+        gobjCommDB = objCommDB
+
+    End Sub
+
+  Public Sub New(ByVal objCommDB As mclsCommDB, ByVal strArg As String)
+    Me.New()
+
+    gobjCommDB = objCommDB
+
+  End Sub
+
+#End Region
+
+#Region " メンバー変数定義 "
+
+    Private Const C_FILE_MyXML As String = "\INI\YA0209_発注入力.xml"                            'Ver1.41.1 ADD
+
+    ''' <summary>
+    ''' Indexes run from 0 to 24, and only 1 to 24 are used. The array index is the key number
+    ''' passed by the panel, not the F-key label. For example, index 6 is F7 New.
+    ''' </summary>
+    Private mblnFkeyUse(24) As Boolean                       'Fキーの有効無効保持
+
+    Private mctrlKey(13) As Control
+    Private mintNewDenp As Integer = 0
+    Private mblnDoubleAction As Boolean = False
+    Private mblnModeASP As Boolean = False
+
+    Private mstrNextFocus As String = ""
+    Private mblnAction実行 As Boolean = False
+#End Region
+
+#Region " イベントプロシージャー "
+    ''' <summary>
+    ''' フォームロード
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub frmYA0209_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        'バージョン番号を取得
+        gstrVER = "Ver " & Me.ProductVersion
+
+
+
+        If gobjCommDB Is Nothing Then
+            gobjCommDB = New clsCommDB.mclsCommDB
+        End If
+
+        ' The connection state is captured before any setup opens the connection, so that
+        ' FormClosed closes it only if it was closed when this form loaded. A connection handed in
+        ' already open is left open for the caller.
+        mIniCnnState = gobjCommDB.mcnnMate.State
+
+        '通常の新規登録
+        genmMode = 処理Mode.新規
+        ' End stops the whole application, not just this form, when start-up processing fails.
+        If fncStartMain() = False Then
+            End
+        End If
+
+        'Xmlファイルが存在しなかった場合の処理
+        subXml_画面定義_Read()                                                    'Ver1.41.4㊸ ADD
+
+        'HEAD初期設定
+        subInit_HeadPanel()
+
+        subInit_FuncPanel(mblnFkeyUse)
+
+        'フォーム上のコントロール初期化
+        subSet_MrsPropaty()
+
+        sub画面初期化(True)
+        Me.mblnModeASP = False
+        Dim vi As System.Diagnostics.FileVersionInfo
+        vi = System.Diagnostics.FileVersionInfo.GetVersionInfo(gstrAPL_PATH & "\clsCommDB.dll")
+        If CDbl(Val(vi.ProductVersion.Replace(".", ""))) >= 2050 Then
+            If gobjCommDB.gintSYS_TYPE = 1 Then
+                Me.mblnModeASP = True
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' フォーム表示
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub frmYA0209_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        ' The function keys and header are drawn and refreshed before master data loads, so the
+        ' screen is visible during the wait.
+        subFkey_Function()
+        CntHP.mcntHP_Disp()
+        Me.Refresh()
+        '初期処理群(DB・マスター情報)
+        subInitDB()
+
+    End Sub
+
+    ''' <summary>
+    ''' フォームクローズイベント
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub frmYA0209_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        '初期情報書込み
+        gobjCommDB.Xml初期設定.Xml担当者 = glngIni担当者.ToString
+        ' The level is written as plain digits. For example, 3 becomes "3".
+        gobjCommDB.Xml初期設定.Xml担当Level = Format(gintIni担当Level, "0")
+
+        gobjCommDB.Xml初期設定.XmlCSV_WRITE_PATHLast = gstrIniCSV_WRITE_PATHLast
+
+        '終了処理
+        gobjCommDB.psb共通終了()
+
+        'クローズ処理
+        If mIniCnnState = ConnectionState.Closed Then
+            gobjCommDB.mcnnMate.Close()
+        End If
+
+    End Sub
+
+
+    ''' <summary>
+    ''' フォームキーダウン
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub frmYA0209_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+        Select Case e.KeyCode
+            Case Keys.ShiftKey
+                CntFP.cntsubFP_Disp(2)
+            Case Keys.F1 To Keys.F24
+                ' Keys.F1 to Keys.F24 are consecutive codes, so F1 maps to 1 and F24 maps to 24.
+                Call CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
+            Case Keys.Up
+                ' The grid and the division combo keep the arrow keys for their own navigation.
+                ' The flag is True only during the backward move, so handlers fired by that focus
+                ' change can tell it came from the Up key.
+                If Me.ActiveControl Is mrsMEISAI = False AndAlso _
+                   Me.ActiveControl Is cboKUBUN = False Then
+                    mblnFlgUpKey = True
+                    '１つ前のコントロールへ（キーが押されたコントロールがボタンの場合にはフォーカスは変わらない）
+                    Me.SelectNextControl(Me.ActiveControl, False, True, True, True)
+                End If
+                ' The flag is cleared whether or not focus moved.
+                mblnFlgUpKey = False
+            Case Keys.Down
+                ' The slip number box is also excluded from moving forward with Down.
+                If Me.ActiveControl Is mrsMEISAI = False AndAlso _
+                   Me.ActiveControl Is cboKUBUN = False AndAlso _
+                   Me.ActiveControl Is txtDenp = False Then
+                    '１つ後のコントロールへ（キーが押されたコントロールがボタンの場合にはフォーカスは変わらない）
+                    Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
+                End If
+
+            Case Keys.PageUp
+            Case Keys.PageDown
+            Case Else
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' フォームキーアップ
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub frmYA0209_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
+        If e.KeyCode = Keys.ShiftKey Then
+            CntFP.cntsubFP_Disp(1)
+        End If
+    End Sub
+
+    Private Sub CntFP_cntFkey_Mouse(ByVal e As Boolean, ByVal intI As Integer) Handles CntFP.cntFkey_Mouse
+        Select Case True
+
+            ' When e is False, the exit checks and normal validation are restored.
+            Case e = False
+                mblnChk_Cancel = False
+                NnsExitCheckSh = True
+                mblnAction実行 = False
+            ' For F1, F3 and F5 master search, field exit checks are switched off, so these keys
+            ' work even when the current field holds invalid input.
+            Case (1 = intI) Or (3 = intI) Or (13 = intI)
+                NnsExitCheckSh = False
+                mblnChk_Cancel = True
+                If 12 = intI Then
+                    mblnAction実行 = True
+                End If
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' ファンクションキー押された時の処理
+    ''' </summary>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
+        Select Case e
+            Case 1      'F1:終了
+                Me.Close()
+            Case 3      'F3:クリア
+                Call sub画面初期化(False)
+                CntFP.mcntFPstrMsg = ""
+                CntFP.cntsubFP_Disp(5)
+                Call subSetFocus_KeyControl()
+            Case 5
+            Case 6      'F7:新規
+                Call subInit_KeyControl(True)
+                genmMode = 処理Mode.新規
+                Call sub処理区分画面設定(genmMode)
+                txtDenp.Text = ""
+                mblnFkeyUse(11) = False
+                Call subFkey_Function()
+                Call subSetFocus_KeyControl()
+            Case 7      'F8:変更
+                Dim objPassWard As frmPassW = Nothing
+                ' The password dialog appears only when the setting is above 0. With 0, change
+                ' mode starts without asking.
+                If 0 < gintIni伝票変更Pass Then
+                    objPassWard = New frmPassW()
+                    objPassWard.ShowDialog()
+                End If
+
+                ' OrElse is required because objPassWard stays Nothing when no password is
+                ' configured. With plain Or, the DialogResult read would run on Nothing.
+                If 0 = gintIni伝票変更Pass OrElse objPassWard.DialogResult = Windows.Forms.DialogResult.Yes Then
+                    genmMode = 処理Mode.変更
+                    Call sub処理区分画面設定(genmMode)
+                    ' Slip search (F11) is enabled only in change and delete modes, where an
+                    ' existing slip must be loaded.
+                    mblnFkeyUse(11) = True
+                    Call subFkey_Function()
+                    Call subSetFocus_KeyControl()
+                End If
+            Case 8      'F9:削除
+                Dim objPassWard As frmPassW = Nothing
+                If 0 < gintIni伝票変更Pass Then
+                    objPassWard = New frmPassW()
+                    objPassWard.ShowDialog()
+                End If
+
+                If 0 = gintIni伝票変更Pass OrElse objPassWard.DialogResult = Windows.Forms.DialogResult.Yes Then
+                    genmMode = 処理Mode.削除
+                    Call sub処理区分画面設定(genmMode)
+                    mblnFkeyUse(11) = True
+                    Call subFkey_Function()
+                    Call subSetFocus_KeyControl()
+                End If
+            Case 11     'F11:伝票検索
+                If genmMode = 処理Mode.変更 Or genmMode = 処理Mode.削除 Then
+                    If fnc検索_FrmDENP_GET() = True Then
+                        If fncGet_1伝票() Then
+                            Call sub表示_1伝票()
+                        End If
+                    End If
+                End If
+            Case 12     'F12:実行
+                ' Execution returns at once while mblnDoubleAction is set. The flag is cleared
+                ' after every run, whether or not it succeeded.
+                If mblnDoubleAction Then Exit Sub
+                mblnAction実行 = True
+                ' Focus moves to the function key panel before execution, so the active input
+                ' control has already lost focus.
+                CntFP.Focus()
+                If fnc実行処理(genmMode) = True Then
+                    ' After a new slip is saved, its number is cleared. The screen re-initialises
+                    ' in the same mode so staff can enter the next slip.
+                    If genmMode = 処理Mode.新規 Then
+                        txtDenp.Text = ""
+                        txtDenp.Refresh()
+                    End If
+
+                    Call sub画面初期化(False)
+                    gblnFlgGuidMsg残す = True
+                    Call subSetFocus_KeyControl()
+
+                End If
+                mblnDoubleAction = False
+                mblnAction実行 = False
+            Case 13     'F5:マスタ検索
+                mblnChk_Cancel = False
+                Call fnc検索ByMasterGet(-14, Nothing)
+                CntFP.cntsubFP_Disp(1)
+            Case 17
+                ' The settings form changes the item data. The file is written only when it
+                ' returns Yes.
+                Dim frm設定 = New frmYA0209_設定                 'Ver1.41.3⑧ ADD
+                frm設定.ShowDialog()
+                If frm設定.DialogResult = System.Windows.Forms.DialogResult.Yes Then
+                    ' Order matters here. The file is written first, then re-read into mXml画面定義,
+                    ' then copied to the item data, the screen fields and the key controls.
+                    subSaveMyXML()
+                    subXml_画面定義_Read()
+                    subXml_to_項目Data()
+                    sub画面項目セット処理()
+                    sub画面初期化(True)
+                End If
+                frm設定 = Nothing
+                CntFP.cntsubFP_Disp(1)
+                subSetFocus_KeyControl()
+
+        End Select
+    End Sub
+#End Region
+
+    ''' <summary>
+    ''' カスタマイズされた区分をXMLに記録する
+    ''' </summary>
+    ''' <remarks>Ver1.41.3⑧ ADD</remarks>
+    Private Sub subSaveMyXML()
+        Dim strFILE_NAME As String
+
+        strFILE_NAME = gstrAPL_PATH & C_FILE_MyXML
+        ' False overwrites the file instead of appending. Encoding.Default is the system ANSI code
+        ' page, not UTF-8.
+        Dim sw As New StreamWriter(strFILE_NAME, False, Encoding.Default)
+
+
+        Dim xs As New Serialization.XmlSerializer(GetType(XmlData))
+
+        With mXml画面定義
+            ' Each index from 2 to 13 of gudt項目Data goes to its own XML element. Changing an index
+            ' changes which screen field that element stores.
+            .Xml区分 = fncMake1Line(gudt項目Data(2))
+            .Xml委託仕入 = fncMake1Line(gudt項目Data(3))
+            .Xml伝票印刷 = fncMake1Line(gudt項目Data(4))
+            .Xml店舗 = fncMake1Line(gudt項目Data(5))
+            .Xml仕入先 = fncMake1Line(gudt項目Data(6))
+            .Xmlブランド = fncMake1Line(gudt項目Data(7))
+            .Xml備考 = fncMake1Line(gudt項目Data(8))
+            .Xml担当者 = fncMake1Line(gudt項目Data(9))
+            .Xml掛率 = fncMake1Line(gudt項目Data(10))
+            .Xml処理日付 = fncMake1Line(gudt項目Data(11))
+            .Xml納品日付 = fncMake1Line(gudt項目Data(12))
+            .Xml伝票番号 = fncMake1Line(gudt項目Data(13))
+        End With
+        xs.Serialize(sw, mXml画面定義)
+
+        sw.Close()
+    End Sub
+
+    ''' <summary>
+    ''' 業務モード変更処理
+    ''' </summary>
+    ''' <param name="enmMode"></param>
+    ''' <remarks></remarks>
+    Private Sub sub処理区分画面設定(ByVal enmMode As 処理Mode)
+        Select Case enmMode
+            Case 処理Mode.新規
+                Me.BackColor = gcolB新規
+                pnlKey.BackColor = gcolB新規
+                pnlTAIL.BackColor = gcolB新規
+                Me.lbl処理区分.Text = gstr新規処理
+                Me.lbl処理区分.ForeColor = gcolF新規
+                Me.lbl処理区分.Text = gstr新規処理
+                mrsMEISAI.EditType = EditType.Overwrite
+            Case 処理Mode.変更
+                Me.BackColor = gcolB変更
+                pnlKey.BackColor = gcolB変更
+                pnlTAIL.BackColor = gcolB変更
+                Me.lbl処理区分.Text = gstr新規処理
+                Me.lbl処理区分.ForeColor = gcolF変更
+                Me.lbl処理区分.Text = gstr変更処理
+                mrsMEISAI.EditType = EditType.Overwrite
+            Case 処理Mode.削除
+                Me.BackColor = gcolB削除
+                pnlKey.BackColor = gcolB削除
+                pnlTAIL.BackColor = gcolB削除
+                Me.lbl処理区分.Text = gstr新規処理
+                Me.lbl処理区分.ForeColor = gcolF削除
+                Me.lbl処理区分.Text = gstr削除処理
+                ' In delete mode the lines are read-only, so a loaded slip can be deleted but not
+                ' edited.
+                mrsMEISAI.EditType = EditType.ReadOnly
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Both modes enable only Clear and Execute, and the new state is pushed to the panel.
+    ''' </summary>
+    Private Sub sub処理区分Fkey設定(ByVal enmMode As 処理Mode)
+        Select Case enmMode
+            Case 処理Mode.新規
+                mblnFkeyUse(1) = False                   'F1 ::終了
+                mblnFkeyUse(3) = True                    'F3 ::クリア
+                mblnFkeyUse(5) = False                   'F5 ::表示
+                mblnFkeyUse(6) = False                   'F7 ::新規
+                mblnFkeyUse(7) = False                   'F8 ::変更
+                mblnFkeyUse(8) = False                   'F9 ::削除
+                mblnFkeyUse(9) = False                   'F10::検索
+                mblnFkeyUse(11) = False                  'F11::伝票検索
+                mblnFkeyUse(12) = True                   'F12::実行
+                mblnFkeyUse(13) = False                  'F5 ::マスタ検索
+                mblnFkeyUse(17) = False                  'F17::設定
+
+
+            Case 処理Mode.変更, 処理Mode.削除
+                mblnFkeyUse(1) = False                   'F1 ::終了
+                mblnFkeyUse(3) = True                    'F3 ::クリア
+                mblnFkeyUse(5) = False                   'F5 ::表示
+                mblnFkeyUse(6) = False                   'F7 ::新規
+                mblnFkeyUse(7) = False                   'F8 ::変更
+                mblnFkeyUse(8) = False                   'F9 ::削除
+                mblnFkeyUse(9) = False                   'F10::検索
+                mblnFkeyUse(11) = False                  'F11::伝票検索
+                mblnFkeyUse(12) = True                   'F12::実行
+                mblnFkeyUse(13) = False                  'F5 ::マスタ検索
+                mblnFkeyUse(17) = False                  'F17::設定
+
+        End Select
+
+        Call subFkey_Function()
+
+    End Sub
+
+    ''' <summary>
+    ''' 初期処理グループ作成
+    ''' 1：担当者
+    ''' 2：部門
+    ''' 3：店舗
+    ''' 4：仕入先
+    ''' 5：税マスタ参照
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub subInitDB()
+
+        Me.CntFP.mcntFPstrMsg = " 初期情報を取得中・・・  しばらくお待ち下さい"
+        CntFP.cntsubFP_Disp(5)
+        Me.CntFP.Refresh()
+
+        Dim strMessage As String
+
+        ' A non-empty message means start-up data failed to load, and the form closes.
+        strMessage = modYA0209.fncInitDB()
+
+        If strMessage <> "" Then
+            MessageBox.Show(strMessage, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Me.Close()
+            Exit Sub
+        End If
+
+        'アサインドロー情報 2015/9/25 ADD ---START---
+        Dim adrtxi As GrapeCity.Win.ElTabelle.Template
+        adrtxi = Me.mrsMEISAI.Template
+        ' Column 17 is hidden by drawing its text in its background colour and blocking
+        ' activation. It is not removed, so column positions in the template stay the same.
+        If gblnTagEnable = False Then
+
+            adrtxi.ColumnHeaders(17, 1).ForeColor = adrtxi.ColumnHeaders(17, 1).BackColor
+            adrtxi.Cells(17, 1).ForeColor = adrtxi.Cells(17, 1).BackColor
+            adrtxi.Cells(17, 1).CanActivate = gblnTagEnable
+        End If
+
+        If gblnNameEnable = False Then
+
+            adrtxi.Cells(1, 1).CanActivate = gblnNameEnable
+        End If
+        ' The edited template is assigned back to the grid.
+        Me.mrsMEISAI.Template = adrtxi
+        'アサインドロー情報 2015/9/25 ADD --- END ----
+
+        ''部門索引Get
+        Call subMF_Index_Get_Tenpo(cboTenpo)
+        Call subMF_Index_Get_Siire(cboSiire)
+        Call subMF_Index_Get_Tanto(cboTanto)
+        Call subMF_Index_Get_Bumon(Nothing)
+        Call subMF_Index_Get_Maker(cboBland)
+        '季節名称索引Get
+        Call subMF_Index_Get_その他名(gdtb季節, 3, Nothing)
+
+        'スタイルカラー②使用区分="0"ならば商品名称からカラー名称を取得する
+        If gblnColorNameType = False Then
+            ' The header gets an asterisk and colour names are loaded from the colour table when
+            ' colour name type 2 is not used.
+            Me.mrsMEISAI.ColumnHeaders(2, 0).Value = "カラー*"
+            Call subMF_Index_Get_その他名(gdtbColor, 8, Nothing)
+        End If
+
+        With gobjSName
+            .mintKaisya = gintIni会社
+            .mintFromMain = 700
+            .mintToMain = 799
+        End With
+
+        If gblnSizeNameType = True Then
+            gobjSName.fncGetPaternSize_New(gdtbSIZE, 1)
+        Else
+            gobjSName.fncGetPaternSize(gdtbSIZE)
+        End If
+
+        Dim strLabelRoot As String = Application.StartupPath & "\Label"        ' 修正 2015/10/14 ラベル
+        'ラベルフォーマット読込(ラベルフォーマットフォルダは変更不可なので直指定（将来的に要検討・・・）)
+
+        If Me.mblnModeASP = True Then
+            ' In ASP mode, labels are read from the client's C drive through the Remote Desktop
+            ' redirected share.
+            strLabelRoot = "\\tsclient\c\MATE\Label"
+        End If
+        Call SetLayoutFiles(strLabelRoot, glstLayOut)
+
+        subTANTO_Get(False)
+        ''担当者入力  2012/04/05 ADD 
+        Me.CntHP.mcntHP_NAME(8) = glngIni担当者.ToString
+        ' This loop has no other exit. It keeps asking for staff until the header holds a positive
+        ' code, and CLng throws if that header text is not numeric.
+        Do While CLng(CntHP.mcntHP_NAME(8)) <= 0
+            subTANTO_Get(False)
+        Loop
+        Me.CntHP.mcntHP_Disp()
+        Call sub画面初期化(False)
+        ''モバイルで起動されてモバイルに切り替えらないフォームノエラーをなくす 2016/06/20 ADD 
+        Me.txtTanto.Text = glngIni担当者.ToString
+        Me.lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, glngIni担当者)
+
+        '100521
+        '起動時の処理店舗、部門の入力制御
+        If gintIni処理店舗 <> 99999 Then
+            '初期処理店舗を設定
+            Me.txtTenpo.Text = gintIni処理店舗.ToString
+            Me.txtTenpo.Enabled = False
+            Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
+
+            Me.cboTenpo.Enabled = False
+        End If
+        ' Whichever branch ran, the store box then shows gintIni店舗.
+        Me.txtTenpo.Text = gintIni店舗.ToString
+        Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
+
+        Me.cboKUBUN.Focus()
+        mblnChk_Cancel = False
+
+
+    End Sub
+
+
+
+    ''' <summary>
+    ''' ファンクションキーの表示
+    ''' </summary>
+    ''' <remarks></remarks>
+    Private Sub subFkey_Function()
+        Dim intI As Integer
+
+        ' This pushes every flag to the panel and redraws it, so it must be called after any
+        ' change to mblnFkeyUse.
+        For intI = 1 To 24
+            CntFP.mcntFPintF_FUNC(intI) = mblnFkeyUse(intI)
+        Next
+
+        Me.CntFP.cntsubFP_Disp(1)
+
+    End Sub
+
+
+    ''' <summary>
+    ''' グリッドテキストボックス離脱時イベント
+    ''' </summary>
+    ''' <param name="sender"></param>
+    ''' <param name="e"></param>
+    ''' <remarks></remarks>
+    Private Sub subTextBox_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+
+    ''' <summary>
+    ''' 画面初期化処理
+    ''' </summary>
+    ''' <param name="blnKeyInit"></param>
+    ''' <remarks></remarks>
+    Private Sub sub画面初期化(ByVal blnKeyInit As Boolean)
+
+        ' While this is True, subTANTO_Get skips its staff check, so resetting fields here cannot
+        ' trigger a check or master search. It is cleared again at the end.
+        mblnChk_Cancel = True
+
+        'キー制御の初期化
+        Call subInit_KeyControl(blnKeyInit)
+
+
+        With Me
+            .lblTkosu.Text = "0"
+            .lblTDkei.Text = "0"
+            .lblTUkei.Text = "0"
+        End With
+
+        Call sub処理区分画面設定(genmMode)
+
+        If blnKeyInit = False Then
+
+            With Me
+                If .pnlKey.Enabled = False Then .pnlKey.Enabled = True
+                If gintIni処理店舗 = 99999 Then
+                    If .txtTenpo.Enabled = False Then .txtTenpo.Enabled = True
+                    If .cboTenpo.Enabled = False Then .cboTenpo.Enabled = True
+                End If
+                If .cboKUBUN.Enabled = False Then .cboKUBUN.Enabled = True
+                If .txtSiire.Enabled = False Then .txtSiire.Enabled = True
+                If .cboSiire.Enabled = False Then .cboSiire.Enabled = True
+                If .chkItaku.Enabled = False Then .chkItaku.Enabled = True
+                If .txtSDate.Enabled = False Then .txtSDate.Enabled = True
+                If .txtDenp.Enabled = False Then .txtDenp.Enabled = True
+                If .txtBland.Enabled = False Then .txtBland.Enabled = True
+                If .cboBland.Enabled = False Then .cboBland.Enabled = True
+
+            End With
+
+            ' After a reset, Execute (F12) stays off until a mode key enables it.
+            mblnFkeyUse(1) = True               'F1 ::終了
+            mblnFkeyUse(3) = True               'F3 ::クリア
+            mblnFkeyUse(6) = True               'F7 ::新規
+            mblnFkeyUse(7) = True               'F8 ::変更
+            mblnFkeyUse(8) = True               'F9 ::削除
+            mblnFkeyUse(9) = False              'F10::検索
+            If genmMode = 処理Mode.新規 Then
+                mblnFkeyUse(11) = False         'F11::伝票検索
+            Else
+                mblnFkeyUse(11) = True          'F11::伝票検索
+            End If
+            mblnFkeyUse(12) = False             'F12::実行
+            mblnFkeyUse(13) = True              'F5 ::マスタ検索
+            ' The settings key (F17) is never offered in ASP mode.
+            mblnFkeyUse(17) = Not Me.mblnModeASP    'F17::設定
+
+            mblnFkeyUse(5) = False             'F5 ::表示
+            Call subFkey_Function()
+
+            '配列クリア
+            If 0 < Me.mrsMEISAI.MaxMRows Then
+                Me.mrsMEISAI.Clear()
+                Me.mrsMEISAI.MaxMRows = 0
+            End If
+
+            ' ReDim without Preserve discards all line data. It leaves 6 elements and 11 by 6
+            ' sub-elements.
+            ReDim gudtMeisai(5)
+            ReDim gudtMeisaiSub(10, 5)
+
+        End If
+        mstrNextFocus = ""
+
+        mblnChk_Cancel = False
+
+    End Sub
+
+
+    ''' <summary>
+    ''' 担当者入力 新規
+    ''' </summary>
+    ''' <param name="blnCheck">True:担当者入力互換</param>
+    ''' <remarks></remarks>
+    Private Sub subTANTO_Get(ByVal blnCheck As Boolean)
+
+        ' The error flag starts True and is cleared only by subTANTO_OK. It stays True when the
+        ' check is skipped or fails.
+        mblnERR_On = True
+
+        If mblnChk_Cancel = False Then
+            Dim blnRet As Boolean
+            Dim lngTANTO As Long
+            lngTANTO = CntHP.mcntHP_NAME(8)
+            With gobjTanto
+                .mintKAISYA = gintIni会社
+                .mlngCD = lngTANTO
+
+                blnRet = .fncTANTO_Check
+            End With
+            If blnRet = True Then
+                If blnCheck = False Then
+                    subTANTO_OK(lngTANTO)
+                Else
+                    ' A staff password of 0 means none, and the dialog is skipped.
+                    If (gobjTanto.mintPassWord = 0) Then
+                        subTANTO_OK(lngTANTO)
+                    Else
+                        gobjPassWord.ShowDialog()
+
+                        ' A wrong password keeps the error flag set and reopens master search.
+                        If gobjTanto.mintPassWord = gobjPassWord.mintPassWord Then
+                            subTANTO_OK(lngTANTO)
+                        Else
+                            Dim strMSG As String
+                            strMSG = "パスワードが違います。担当者入力できません"
+                            MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            mblnERR_On = True
+                            fnc検索ByMasterGet(0, Nothing)
+                        End If
+
+                    End If
+
+                End If
+            Else
+                ' An unknown code puts a "not registered" name in the header and opens master
+                ' search.
+                CntHP.mcntHP_NAME(9) = "担当者未登録"                 '100517
+                mblnERR_On = True
+                fnc検索ByMasterGet(0, Nothing)
+            End If
+        End If
+
+        CntHP.mcntHP_Disp()
+        mblnChk_Cancel = False
+
+    End Sub
+
+    Private Sub subTANTO_OK(ByVal lngTANTO As Long)
+        ' The code is zero-padded to five digits. For example, 42 becomes "00042".
+        CntHP.mcntHP_NAME(8) = Format(lngTANTO, "00000")
+        CntHP.mcntHP_NAME(9) = gobjTanto.mstrTANTO_Name
+
+        glngIni担当者 = lngTANTO
+        gintIni担当Level = gobjTanto.mintLevel
+
+        mblnERR_On = False
+    End Sub
+End Class
