@@ -1,0 +1,41 @@
+' Stand-in for clsTANTO.mclsTANTO (the maker's staff master class, table TANTO).
+Namespace clsTANTO
+
+    Public Class mclsTANTO
+        Public mcnnMate As OracleConnection
+        Public mobjcommDB As clsCommDB.mclsCommDB
+
+        Public mintKAISYA As Integer
+        Public mlngCD As Long
+        Public mstrTANTO_Name As String = ""
+        Public mintLevel As Integer
+        Public mintPassWord As Integer
+
+        ''' <summary>担当者 mlngCD の名称・レベル・パスワードを取得（無ければFalse）</summary>
+        Public Function fncTANTO_Check() As Boolean
+            Dim strSql As String = "select NM, TLEVEL, PASSWORD from TANTO where KAISYA = :KAISYA and CD = :CD"
+            mstrTANTO_Name = ""
+            mintLevel = 0
+            mintPassWord = 0
+            Try
+                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mintKAISYA, "CD", mlngCD).ExecuteReader
+                Dim blnRtn As Boolean = objRd.Read
+                If blnRtn Then
+                    mstrTANTO_Name = objRd("NM")
+                    mintLevel = objRd("TLEVEL")
+                    mintPassWord = objRd("PASSWORD")
+                End If
+                objRd.Close()
+                Return blnRtn
+            Catch ex As Exception
+                clsCommDB.subErr(mobjcommDB, strSql, ex)
+                Return False
+            End Try
+        End Function
+
+        Public Function fncSQL_DataTable_Index_Get(ByVal dtb As DataTable) As Boolean
+            Return clsCommDB.fncIndexGet(mcnnMate, mobjcommDB, "TANTO", mintKAISYA, dtb)
+        End Function
+    End Class
+
+End Namespace
