@@ -105,6 +105,13 @@ Friend Module FormDriver
             .Invoke(frm, New Object() {New Message(), key})
     End Sub
 
+    ''' <summary>Raises a key press on a control as the keyboard does (KeyDown handlers included).</summary>
+    Friend Sub subKeyDown(ByVal ctl As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(ctl, New Object() {New KeyEventArgs(key)})
+        subPump(100)
+    End Sub
+
     ''' <summary>The first control of type T inside ctl.</summary>
     Friend Function fncFind(Of T As Control)(ByVal ctl As Control) As T
         For Each c As Control In ctl.Controls
