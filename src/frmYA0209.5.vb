@@ -369,7 +369,7 @@ Partial Public Class frmYA0209
                     gudtMeisai(intGyou + 1).decKOSU = 0
                     For i = 1 To 10
                         gudtMeisaiSub(i, intGyou + 1).decKOSU = 0
-                        mrsMEISAI(intGyou, i + 2, 1).Value = 0
+                        mrsMEISAI(intGyou, i + 3, 1).Value = 0
                     Next
                     fncCheckSet_MrsValue = 0
                 End If
