@@ -58,6 +58,7 @@ Namespace GrapeCity.Win.ElTabelle
             Controls.Add(VBar)
             AddHandler Editor.KeyDown, Sub(s, e) OnKeyDown(e)
             AddHandler Editor.KeyPress, AddressOf EditorKeyPress
+            AddHandler Editor.GotFocus, Sub(s, e) Invalidate()     ' the active cell's frame, also when a click brings the focus back
             AddHandler Editor.TextChanged, Sub(s, e) If Not loading Then dirty = True
             AddHandler Editor.MouseDown, Sub(s, e) OnMouseDown(New MouseEventArgs(e.Button, e.Clicks, e.X + Editor.Left, e.Y + Editor.Top, e.Delta))
             AddHandler VBar.ValueChanged, Sub(s, e)
