@@ -739,7 +739,7 @@ Partial Public Class frmYA0209
                             strMSG = "パスワードが違います。担当者入力できません"
                             MessageBox.Show(strMSG, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             mblnERR_On = True
-                            fnc検索ByMasterGet(0, Nothing)
+                            fnc検索ByMasterGet(-14, Nothing)
                         End If
 
                     End If
@@ -750,7 +750,7 @@ Partial Public Class frmYA0209
                 ' search.
                 CntHP.mcntHP_NAME(9) = "担当者未登録"                 '100517
                 mblnERR_On = True
-                fnc検索ByMasterGet(0, Nothing)
+                fnc検索ByMasterGet(-14, Nothing)
             End If
         End If
 
