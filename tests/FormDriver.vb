@@ -85,8 +85,14 @@ Friend Module FormDriver
         gdlgYesNo = DialogResult.Yes
         gobjCommDB = Nothing
         Dim frm As frmYA0209 = YA0209.My.MyProject.Forms.frmYA0209
+        Dim blnShown As Boolean = False
+        AddHandler frm.Shown, Sub() blnShown = True
         frm.Show()
-        subPump(1500)
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do Until blnShown OrElse frm.IsDisposed OrElse sw.ElapsedMilliseconds > 15000
+            subPump(50)
+        Loop
+        subPump(300)
         Return frm
     End Function
 
