@@ -507,7 +507,6 @@ Partial Public Class frmYA0209
         Me.txtTenpo.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex).Item("CD").ToString
         Me.lblTenpoNM.Text = gdtbTENPO.Rows(cboTenpo.SelectedIndex).Item("NM").ToString
 
-        cboTenpo.Width -= lblTenpoNM.Width
         Me.txtSiire.Focus()
     End Sub
 
@@ -546,7 +545,6 @@ Partial Public Class frmYA0209
         Me.txtBland.Text = gdtbMAKER.Rows(cboBland.SelectedIndex).Item("CD").ToString
         Me.lblBlandNM.Text = gdtbMAKER.Rows(cboBland.SelectedIndex).Item("NM").ToString
 
-        cboBland.Width -= lblBlandNM.Width
         Me.txtBiko.Focus()
     End Sub
 
@@ -562,7 +560,6 @@ Partial Public Class frmYA0209
     Private Sub cboTanto_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboTanto.SelectionChangeCommitted
         Me.txtTanto.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("CD").ToString
         Me.lblTantoNM.Text = gdtbTANTO.Rows(cboTanto.SelectedIndex).Item("NM").ToString
-        cboTanto.Width -= lblTantoNM.Width
         Me.txt掛率.Focus()
     End Sub
 
