@@ -182,7 +182,7 @@ Public Class LookupTests
         Const strIns As String = "INSERT INTO HACY (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO, MGYO, MPOS, NDATE, TANTO, MAKER, BUMON," &
             " HINBAN, NAME, COLONO, SIZEPAT, SIZENO, SIZENAME, KOSU, UKIN, DKIN) VALUES (1, :P0, :P1, 1, :P2, :P3, 1, 1, 2, :P0, 1, 1, 10," &
             " 'BS-1001', 'シャツ', 3, 701, 2, 'M', 4, 1000, 600)"
-        subExecSql(strIns, 20240110, 1, 1, 901)
+        subExecSql(strIns, 20240110, 3, 1, 901)
         subExecSql(strIns, 20240111, 2, 3, 902)
         Try
             subRunUI(Sub()
@@ -195,11 +195,12 @@ Public Class LookupTests
                                           subPressKey(dlg, Keys.Enter)
                                           subPressKey(dlg, Keys.Escape)
                                       End Sub
+                         frm.txtTenpo.Text = "3"
                          frm.txtSiire.Text = "3"
                          Dim strDenp As String = frm.txtDenp.Text
                          frm.CntFP.cntFkey_Down_Chk(11)
                          subPump()
-                         Assert.Equal({"1", "3", strDenp}, {frm.txtTenpo.Text, frm.txtSiire.Text, frm.txtDenp.Text})
+                         Assert.Equal({"3", "3", strDenp}, {frm.txtTenpo.Text, frm.txtSiire.Text, frm.txtDenp.Text})
                          frm.txtSiire.Text = ""
                          gsubDialog = Sub(dlg)
                                           lstCount.Add(fncFind(Of ListView)(dlg).Items.Count)
@@ -208,7 +209,7 @@ Public Class LookupTests
                          frm.CntFP.cntFkey_Down_Chk(11)
                          subPump()
                          Assert.Equal({0, 1}, lstCount)
-                         Assert.Equal({"2024/01/10", "1", "1", "901"}, {frm.txtSDate.Text, frm.txtTenpo.Text, frm.txtSiire.Text, frm.txtDenp.Text})
+                         Assert.Equal({"2024/01/10", "3", "1", "901"}, {frm.txtSDate.Text, frm.txtTenpo.Text, frm.txtSiire.Text, frm.txtDenp.Text})
                          Assert.Equal("BS-1001", frm.mrsMEISAI(0, "HINBAN").Text)
                          Assert.Equal("4", frm.mrsMEISAI(0, "SIZE02_KOSU").Text)
                          Assert.Empty(glstMessages)
