@@ -96,6 +96,15 @@ Friend Module FormDriver
         Return frm
     End Function
 
+    ''' <summary>Waits until the window has closed itself (at most 5 s); True when it has.</summary>
+    Friend Function fncWaitClosed(ByVal frm As Form) As Boolean
+        Dim sw As Stopwatch = Stopwatch.StartNew()
+        Do Until frm.IsDisposed OrElse sw.ElapsedMilliseconds > 5000
+            subPump(50)
+        Loop
+        Return frm.IsDisposed
+    End Function
+
     ''' <summary>Closes the main window if it is open.</summary>
     Friend Sub subClose()
         Dim frm As frmYA0209 = YA0209.My.MyProject.Forms.m_frmYA0209

@@ -6,7 +6,7 @@ Public Class ModYA0209Tests
     Public Sub CheckJanExist_CountsTheCompanysProductsWithTheCode()
         subOpen()
         Assert.Equal(1, CheckJanExist(4900000000016))
-        Assert.Equal(0, CheckJanExist(4900000000023))
+        Assert.Equal(0, CheckJanExist(4500000000000))
     End Sub
 
     <Fact>

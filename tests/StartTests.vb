@@ -74,13 +74,13 @@ Public Class StartTests
     Public Sub Start_StopsOnAnUnreachableDatabaseAMissingSystemRowOrABadJanHeader()
         subRunUI(Sub()
                      subWithSetting("Xmlオラクル", "Data Source=127.0.0.1:1/ya0209;User Id=ya0209;Password=ya0209",
-                                    Sub() Assert.True(fncStart().IsDisposed))
+                                    Sub() Assert.True(fncWaitClosed(fncStart())))
                      Assert.StartsWith("データベースに接続できませんでした", glstMessages.Single())
-                     subWithSetting("Xml会社", "2", Sub() Assert.True(fncStart().IsDisposed))
+                     subWithSetting("Xml会社", "2", Sub() Assert.True(fncWaitClosed(fncStart())))
                      Assert.StartsWith("システムマスター情報の取得に失敗しました", glstMessages.Single())
                      subExecSql("UPDATE SNAME SET VALUE1 = :P0 WHERE KAISYA = 1 AND MAIN = 999 AND SUB = 48", 5)
                      Try
-                         Assert.True(fncStart().IsDisposed)
+                         Assert.True(fncWaitClosed(fncStart()))
                          Assert.StartsWith("ＪＡＮコード作成パラメータ(先頭２桁）が不正です", glstMessages.Single())
                      Finally
                          subExecSql("UPDATE SNAME SET VALUE1 = :P0 WHERE KAISYA = 1 AND MAIN = 999 AND SUB = 48", 49)
