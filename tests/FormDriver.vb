@@ -154,8 +154,12 @@ Friend Module FormDriver
         End Get
     End Property
 
-    ''' <summary>Runs act with one element of the common settings file changed, then restores the file.</summary>
+    ''' <summary>
+    ''' Runs act with one element of the common settings file changed, then restores the file. An
+    ''' open main window is closed first, since closing writes the settings back.
+    ''' </summary>
     Friend Sub subWithSetting(ByVal strName As String, ByVal strValue As String, ByVal act As Action)
+        subClose()
         Dim strOld As String = File.ReadAllText(gstrSettingsFile)
         File.WriteAllText(gstrSettingsFile, Regex.Replace(strOld, "<" & strName & ">[^<]*</" & strName & ">|<" & strName & " />",
                                                           "<" & strName & ">" & strValue & "</" & strName & ">"))
