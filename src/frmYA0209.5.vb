@@ -256,10 +256,10 @@ Partial Public Class frmYA0209
             Return -1
         End If
 
-        ' The +1 offset means the data arrays need at least MaxMRows + 1 slots, and 5 spare are
-        ' added. gudtMeisaiSub keeps the row as its last dimension because ReDim Preserve can
-        ' resize only the last dimension.
-        If gudtMeisai.Length <= mrsMEISAI.MaxMRows Then
+        ' The +1 offset and the "*" row appended below mean the data arrays need at least
+        ' MaxMRows + 2 slots, and 5 spare are added. gudtMeisaiSub keeps the row as its last
+        ' dimension because ReDim Preserve can resize only the last dimension.
+        If gudtMeisai.Length <= mrsMEISAI.MaxMRows + 1 Then
             ReDim Preserve gudtMeisai(mrsMEISAI.MaxMRows + 5)
             ReDim Preserve gudtMeisaiSub(10, mrsMEISAI.MaxMRows + 5)
         End If
@@ -306,7 +306,7 @@ Partial Public Class frmYA0209
                             mrsMEISAI.RowHeaders(intGyou, 0, 0).Caption = (intGyou + 1).ToString
                             mrsMEISAI.MaxMRows += 1
                             mrsMEISAI.RowHeaders(mrsMEISAI.MaxMRows - 1, 0, 0).Caption = "*"
-                            gudtMeisai(intGyou + 1).intLABELNO = gudtMeisai(intGyou).intLABELNO
+                            gudtMeisai(intGyou + 2).intLABELNO = gudtMeisai(intGyou + 1).intLABELNO
                         End If
                     End If
                 End If
