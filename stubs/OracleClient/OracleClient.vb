@@ -51,6 +51,7 @@ Namespace System.Data.OracleClient
         End Sub
 
         Public Function BeginTransaction() As OracleTransaction
+            If mrdOpen IsNot Nothing AndAlso Not mrdOpen.IsClosed Then mrdOpen.Close()
             Return New OracleTransaction(Me, mcnn.BeginTransaction())
         End Function
 
