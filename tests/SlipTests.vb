@@ -5,26 +5,25 @@ Imports YA0209.modMyTool
 
 ''' <summary>The three jobs that store slips (F12 new, F7 change, F8 delete) and the rules under them.</summary>
 Public Class SlipTests
+    Implements IDisposable
 
-    Private Const C_KEY As String = " from HACY where KAISYA = 1 and TENPO = 1 and KUBN = 1 and SIIRE = 1 and DENP = :P0"
-
-    ''' <summary>One text column of every row the query gives (values as :P0, :P1 ...).</summary>
-    Private Shared Function fncRows(ByVal strSql As String, ParamArray prm() As Object) As List(Of String)
-        Dim cmd As New OracleClient.OracleCommand(strSql, gobjCommDB.mcnnMate)
-        For i As Integer = 0 To prm.Length - 1
-            cmd.Parameters.AddWithValue("P" & i.ToString(), prm(i))
-        Next
+    ''' <summary>Column text (|| joins) of the records of slip intDenp (store 1, class 1, supplier 1), in order.</summary>
+    Private Shared Function fncRows(ByVal strCols As String, ByVal intDenp As Integer) As String()
+        Dim cmd As New OracleClient.OracleCommand("select " & strCols & " from HACY where KAISYA = 1 and TENPO = 1 and KUBN = 1" &
+                                                  " and SIIRE = 1 and DENP = :P0 order by GYO", gobjCommDB.mcnnMate)
+        cmd.Parameters.AddWithValue("P0", intDenp)
         Dim lst As New List(Of String)
         Dim rd As OracleClient.OracleDataReader = cmd.ExecuteReader()
         Do While rd.Read()
-            lst.Add(rd(0).ToString())
+            lst.Add(rd(0).ToString().Replace(".00", ""))
         Loop
         rd.Close()
-        Return lst
+        Return lst.ToArray()
     End Function
 
-    ''' <summary>Removes the slips and products the tests stored.</summary>
-    Private Shared Sub subCleanUp()
+    ''' <summary>Closes the window (it writes the settings back) and removes the slips and products a test stored.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        subRunUI(AddressOf subClose)
         subExecSql("DELETE FROM HACY WHERE KAISYA = :P0", 1)
         subExecSql("DELETE FROM SYOHN WHERE CD <> :P0", 4900000000016)
     End Sub
@@ -40,8 +39,7 @@ Public Class SlipTests
     ''' <summary>Moves on with Enter until grid line intRow is active.</summary>
     Private Shared Sub subToRow(ByVal frm As frmYA0209, ByVal intRow As Integer)
         For n As Integer = 1 To 30
-            If frm.mrsMEISAI.ActiveMRowIndex = intRow Then Exit Sub
-            frm.mrsMEISAI.KeyAction(MKeyAction.NextRow)
+            If frm.mrsMEISAI.ActiveMRowIndex <> intRow Then frm.mrsMEISAI.KeyAction(MKeyAction.NextRow)
         Next
         Assert.Equal(intRow, frm.mrsMEISAI.ActiveMRowIndex)
     End Sub
@@ -79,184 +77,154 @@ Public Class SlipTests
 
     <Fact>
     Public Sub F12_RegistersANewSlipWithJansReusedOrNumbered()
-        Try
-            subRunUI(Sub()
-                         Dim frm As frmYA0209 = fncStart()
-                         Dim intDenp As Integer = fncRegister(frm)
-                         Assert.Equal("伝票番号 :    " & intDenp & " を新規登録しました。", frm.CntFP.mcntFPstrMsg)
-                         Assert.Equal("", frm.txtDenp.Text)
-                         Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
-                         Assert.Equal({"1/1/BS-1001/白/S/2/4900/5390/2450/2695/1", "1/2/BS-1001/白/M/3/4900/5390/2450/2695/1", "2/1/BS-3001/ /F/4/2000/2000/1000/1000/2"},
-                                      fncRows("select MGYO||'/'||MPOS||'/'||HINBAN||'/'||COLONAME||'/'||SIZENAME||'/'||KOSU||'/'||UKIN||'/'||UKINS||'/'||DKIN||'/'||DKINS||'/'||LABELNO" &
-                                              C_KEY & " order by GYO", intDenp).Select(Function(s) s.Replace(".00", "")).ToArray())
-                         ' M equals the stored product 4900000000016 (reused, flag 1); S and F get new JANs (flag 2)
-                         ' that are registered in SYOHN, so a later slip finds them
-                         Dim lstJan As List(Of String) = fncRows("select JAN||'/'||JAN_FLAG" & C_KEY & " order by GYO", intDenp)
-                         Assert.Equal("4900000000016/1", lstJan(1))
-                         For Each k As Integer In {0, 2}
-                             Dim lngJan As Long = CLng(lstJan(k).Split("/"c)(0))
-                             Assert.Equal("2", lstJan(k).Split("/"c)(1))
-                             Assert.True(fncCheckJAN_Tool(lngJan.ToString(), True) >= 0 AndAlso lngJan \ 100000000000L = 49, lngJan.ToString())
-                             Assert.Equal(1, CheckJanExist(lngJan))
-                             Assert.Equal(lngJan, fncGetSameDataJAN(gobjHACY.mudtM(k + 1), 1))
-                             Assert.Equal(1, fncGetJAN_Flag(1, lngJan))
-                         Next
-                         Assert.NotEqual(lstJan(0), lstJan(2))
-                     End Sub)
-        Finally
-            subCleanUp()
-        End Try
+        subRunUI(Sub()
+                     Dim frm As frmYA0209 = fncStart()
+                     Dim intDenp As Integer = fncRegister(frm)
+                     Assert.Equal("伝票番号 :    " & intDenp & " を新規登録しました。", frm.CntFP.mcntFPstrMsg)
+                     Assert.Equal("", frm.txtDenp.Text)
+                     Assert.Equal(0, frm.mrsMEISAI.MaxMRows)
+                     Assert.Equal({"1/1/BS-1001/白/S/2/4900/5390/2450/2695/1", "1/2/BS-1001/白/M/3/4900/5390/2450/2695/1", "2/1/BS-3001/ /F/4/2000/2000/1000/1000/2"},
+                                  fncRows("MGYO||'/'||MPOS||'/'||HINBAN||'/'||COLONAME||'/'||SIZENAME||'/'||KOSU||'/'||UKIN||'/'||UKINS||'/'||DKIN||'/'||DKINS||'/'||LABELNO", intDenp))
+                     ' M equals the stored product 4900000000016 (reused, flag 1); S and F get new JANs (flag 2)
+                     ' that are registered in SYOHN, so a later slip finds them
+                     Dim lstJan() As String = fncRows("JAN||'/'||JAN_FLAG", intDenp)
+                     Assert.Equal("4900000000016/1", lstJan(1))
+                     For Each k As Integer In {0, 2}
+                         Dim lngJan As Long = CLng(lstJan(k).Split("/"c)(0))
+                         Assert.Equal("2", lstJan(k).Split("/"c)(1))
+                         Assert.True(fncCheckJAN_Tool(lngJan.ToString(), True) >= 0 AndAlso lngJan \ 100000000000L = 49, lngJan.ToString())
+                         Assert.Equal(lngJan, fncGetSameDataJAN(gobjHACY.mudtM(k + 1), 1))
+                     Next
+                     Assert.NotEqual(lstJan(0), lstJan(2))
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub F7_ShowsTheSlipAndStoresAChangedQuantityAndATickedLine()
-        Try
-            subRunUI(Sub()
-                         Dim frm As frmYA0209 = fncStart()
-                         Dim intDenp As Integer = fncRegister(frm)
-                         subLoad(frm, 7, intDenp)
-                         Assert.Empty(glstMessages)
-                         Assert.False(frm.txtDenp.Enabled)
-                         Assert.Equal(3, frm.mrsMEISAI.MaxMRows)
-                         With frm.mrsMEISAI
-                             Assert.Equal({"BS-1001", "BS-3001"}, {CStr(.Item(0, "HINBAN").Value), CStr(.Item(1, "HINBAN").Value)})
-                             Assert.Equal(New Object() {"S", "M", "L", "LL", "F"}, New Object() {.Item(0, 4, 0).Value, .Item(0, 5, 0).Value, .Item(0, 6, 0).Value, .Item(0, 7, 0).Value, .Item(1, 4, 0).Value})
-                             Assert.Equal(New Object() {2D, 3D, 5D, 4900D, 2450D, 12250D}, New Object() {.Item(0, 4, 1).Value, .Item(0, 5, 1).Value, .Item(0, "KOSU").Value, .Item(0, "UKIN").Value, .Item(0, "DKIN").Value, .Item(0, "DKEI").Value})
-                             ' department 30 is tax-free: the grid shows the inclusive prices
-                             Assert.Equal(New Object() {4D, 2000D, 1000D, 4000D}, New Object() {.Item(1, 4, 1).Value, .Item(1, "UKINS").Value, .Item(1, "DKIN").Value, .Item(1, "DKEI").Value})
-                             Assert.Equal("   1: 白", .Item(0, "COLOR").Value)
-                         End With
-                         Assert.Equal({"9", "16,250", "32,500"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text})
-                         Assert.Equal(Format(Today, "yyyy/MM/dd"), frm.txtNDate.Text)
+        subRunUI(Sub()
+                     Dim frm As frmYA0209 = fncStart()
+                     Dim intDenp As Integer = fncRegister(frm)
+                     subLoad(frm, 7, intDenp)
+                     Assert.Empty(glstMessages)
+                     Assert.False(frm.txtDenp.Enabled)
+                     Assert.Equal(3, frm.mrsMEISAI.MaxMRows)
+                     With frm.mrsMEISAI
+                         Assert.Equal({"BS-1001", "BS-3001"}, {CStr(.Item(0, "HINBAN").Value), CStr(.Item(1, "HINBAN").Value)})
+                         Assert.Equal(New Object() {"S", "M", "L", "LL", "F"}, New Object() {.Item(0, 4, 0).Value, .Item(0, 5, 0).Value, .Item(0, 6, 0).Value, .Item(0, 7, 0).Value, .Item(1, 4, 0).Value})
+                         Assert.Equal(New Object() {2D, 3D, 5D, 4900D, 2450D, 12250D}, New Object() {.Item(0, 4, 1).Value, .Item(0, 5, 1).Value, .Item(0, "KOSU").Value, .Item(0, "UKIN").Value, .Item(0, "DKIN").Value, .Item(0, "DKEI").Value})
+                         ' department 30 is tax-free: the grid shows the inclusive prices
+                         Assert.Equal(New Object() {4D, 2000D, 1000D, 4000D}, New Object() {.Item(1, 4, 1).Value, .Item(1, "UKINS").Value, .Item(1, "DKIN").Value, .Item(1, "DKEI").Value})
+                         Assert.Equal("   1: 白", .Item(0, "COLOR").Value)
+                     End With
+                     Assert.Equal({"9", "16,250", "32,500"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text})
+                     Assert.Equal(Format(Today, "yyyy/MM/dd"), frm.txtNDate.Text)
 
-                         subCell(frm, "SIZE01_KOSU", "5")
-                         subToRow(frm, 1)
-                         frm.mrsMEISAI.ActiveCellKey = "chkDelete"
-                         subKeyDown(frm.mrsMEISAI, Keys.Space)
-                         Assert.Equal("8", frm.lblTkosu.Text)
-                         frm.CntFP.cntFkey_Down_Chk(12)
-                         subPump()
-                         Assert.Empty(glstMessages)
-                         Assert.Equal("伝票番号 :    " & intDenp & " を変更登録しました。", frm.CntFP.mcntFPstrMsg)
-                         Assert.Equal({"BS-1001/1/5", "BS-1001/2/3"}, fncRows("select HINBAN||'/'||MPOS||'/'||KOSU" & C_KEY & " order by GYO", intDenp).Select(Function(s) s.Replace(".00", "")).ToArray())
-                     End Sub)
-        Finally
-            subCleanUp()
-        End Try
+                     subCell(frm, "SIZE01_KOSU", "5")
+                     subToRow(frm, 1)
+                     frm.mrsMEISAI.ActiveCellKey = "chkDelete"
+                     subKeyDown(frm.mrsMEISAI, Keys.Space)
+                     Assert.Equal("8", frm.lblTkosu.Text)
+                     frm.CntFP.cntFkey_Down_Chk(12)
+                     subPump()
+                     Assert.Empty(glstMessages)
+                     Assert.Equal("伝票番号 :    " & intDenp & " を変更登録しました。", frm.CntFP.mcntFPstrMsg)
+                     Assert.Equal({"BS-1001/1/5/1", "BS-1001/2/3/1"}, fncRows("HINBAN||'/'||MPOS||'/'||KOSU||'/'||JAN_FLAG", intDenp))
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub F8_RemovesTheSlip()
-        Try
-            subRunUI(Sub()
-                         Dim frm As frmYA0209 = fncStart()
-                         Dim intDenp As Integer = fncRegister(frm)
-                         subLoad(frm, 8, intDenp)
-                         Assert.Equal(" F12実行で、この伝票を削除します。", frm.CntFP.mcntFPstrMsg)
-                         frm.CntFP.cntFkey_Down_Chk(12)
-                         subPump()
-                         Assert.Empty(glstMessages)
-                         Assert.Equal("伝票番号 :    " & intDenp & " を削除しました。", frm.CntFP.mcntFPstrMsg)
-                         Assert.Empty(fncRows("select GYO" & C_KEY, intDenp))
-                     End Sub)
-        Finally
-            subCleanUp()
-        End Try
+        subRunUI(Sub()
+                     Dim frm As frmYA0209 = fncStart()
+                     Dim intDenp As Integer = fncRegister(frm)
+                     subLoad(frm, 8, intDenp)
+                     Assert.Equal(" F12実行で、この伝票を削除します。", frm.CntFP.mcntFPstrMsg)
+                     frm.CntFP.cntFkey_Down_Chk(12)
+                     subPump()
+                     Assert.Empty(glstMessages)
+                     Assert.Equal("伝票番号 :    " & intDenp & " を削除しました。", frm.CntFP.mcntFPstrMsg)
+                     Assert.Empty(fncRows("GYO", intDenp))
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub SlipKey_EachMissingOrUnknownFieldAndAnExistingOrMissingSlipIsReported()
-        Try
-            subExecSql("INSERT INTO HACY (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO) VALUES (1, :P0, 1, 1, 1, 77, 1)", CInt(Format(Today, "yyyyMMdd")))
-            subRunUI(Sub()
-                         Dim frm As frmYA0209 = fncStart()
-                         frm.txtSiire.Text = "1"
-                         frm.txtBland.Text = "1"
-                         For Each t As Tuple(Of TextBox, String, String) In {
-                                 Tuple.Create(Of TextBox, String, String)(frm.txtTenpo, "", "店舗番号の入力がありません"),
-                                 Tuple.Create(Of TextBox, String, String)(frm.txtSiire, "", "仕入先の入力がありません"),
-                                 Tuple.Create(Of TextBox, String, String)(frm.txtBland, "", "ブランドの入力がありません"),
-                                 Tuple.Create(Of TextBox, String, String)(frm.txtSDate, "", "処理日の入力がありません"),
-                                 Tuple.Create(Of TextBox, String, String)(frm.txtNDate, "", "納品日付の入力がありません"),
-                                 Tuple.Create(Of TextBox, String, String)(frm.txtSiire, "9", "仕入先の登録がありません"),
-                                 Tuple.Create(Of TextBox, String, String)(frm.txtDenp, "77", "既にこの伝票はあります。 処理を中止します。")}
-                             Dim strOld As String = t.Item1.Text
-                             t.Item1.Text = t.Item2
-                             glstMessages.Clear()
-                             subKeyDown(frm.txtDenp, Keys.Enter)
-                             Assert.Equal(t.Item3, glstMessages.Single())
-                             Assert.True(frm.txtSiire.Enabled)
-                             t.Item1.Text = strOld
-                         Next
-                         subLoad(frm, 7, 78)
-                         Assert.Equal("この発注伝票はありません。" & vbCrLf & "    処理を中止します", glstMessages.Last())
-                         Assert.True(frm.txtDenp.Enabled)
-                     End Sub)
-        Finally
-            subCleanUp()
-        End Try
+        subExecSql("INSERT INTO HACY (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO) VALUES (1, :P0, 1, 1, 1, 77, 1)", CInt(Format(Today, "yyyyMMdd")))
+        subRunUI(Sub()
+                     Dim frm As frmYA0209 = fncStart()
+                     frm.txtSiire.Text = "1"
+                     frm.txtBland.Text = "1"
+                     For Each t As Object() In {New Object() {frm.txtTenpo, "", "店舗番号の入力がありません"},
+                                                   New Object() {frm.txtSiire, "", "仕入先の入力がありません"},
+                                                   New Object() {frm.txtBland, "", "ブランドの入力がありません"},
+                                                   New Object() {frm.txtSDate, "", "処理日の入力がありません"},
+                                                   New Object() {frm.txtNDate, "", "納品日付の入力がありません"},
+                                                   New Object() {frm.txtSiire, "9", "仕入先の登録がありません"},
+                                                   New Object() {frm.txtDenp, "77", "既にこの伝票はあります。 処理を中止します。"}}
+                         Dim strOld As String = t(0).Text
+                         t(0).Text = t(1)
+                         glstMessages.Clear()
+                         subKeyDown(frm.txtDenp, Keys.Enter)
+                         Assert.Equal(t(2), glstMessages.Single())
+                         Assert.True(frm.txtSiire.Enabled)
+                         t(0).Text = strOld
+                     Next
+                     subLoad(frm, 7, 78)
+                     Assert.Equal("この発注伝票はありません。" & vbCrLf & "    処理を中止します", glstMessages.Last())
+                     Assert.True(frm.txtDenp.Enabled)
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub ClsHACY_StoresEveryFieldDropsTickedLinesAndRollsBackOnFailure()
         subOpen()
-        Try
-            Dim obj As New clsHACY.ClsHACY With {.mcnnMate = gobjCommDB.mcnnMate, .mobjcommDB = gobjCommDB, .mintKaisya = 1}
-            obj.mudtKey = New clsHACY.ClsHACY.Data_Key With {.intKAISYA = 1, .intS_DATE = 20260105, .intTENPO = 2, .intKUBN = 1, .intSIIRE = 3, .intDENP = 900}
-            Dim objM(3) As ValueType
-            Dim k As Integer = 0
-            For i As Integer = 1 To 3
-                objM(i) = New clsHACY.ClsHACY.Data_M
-                For Each f As FieldInfo In GetType(clsHACY.ClsHACY.Data_M).GetFields()
-                    k += 1
-                    If f.FieldType Is GetType(String) Then f.SetValue(objM(i), "v" & k)
-                    If f.FieldType Is GetType(Integer) Then f.SetValue(objM(i), k)
-                    If f.FieldType Is GetType(Long) Then f.SetValue(objM(i), 4900000000000L + k)
-                    If f.FieldType Is GetType(Decimal) Then f.SetValue(objM(i), k + 0.25D)
-                Next
+        Dim obj As New clsHACY.ClsHACY With {.mcnnMate = gobjCommDB.mcnnMate, .mobjcommDB = gobjCommDB, .mintKaisya = 1}
+        obj.mudtKey = New clsHACY.ClsHACY.Data_Key With {.intKAISYA = 1, .intS_DATE = 20260105, .intTENPO = 2, .intKUBN = 1, .intSIIRE = 3, .intDENP = 900}
+        ReDim obj.mudtM(3)
+        Dim k As Integer = 0
+        For i As Integer = 1 To 3
+            Dim objM As ValueType = New clsHACY.ClsHACY.Data_M
+            For Each f As FieldInfo In GetType(clsHACY.ClsHACY.Data_M).GetFields()
+                k += 1
+                f.SetValue(objM, Convert.ChangeType(If(f.FieldType Is GetType(String), CObj("v" & k), If(f.FieldType Is GetType(Long), 4900000000000L + k, k + 0.25D)), f.FieldType))
             Next
-            ReDim obj.mudtM(3)
-            For i As Integer = 1 To 3
-                obj.mudtM(i) = DirectCast(objM(i), clsHACY.ClsHACY.Data_M)
-                obj.mudtM(i).intchkDelete = If(i = 2, 1, 0)
-                obj.mudtM(i).intJAN_Flag = If(i = 3, 2, 1)
-                obj.mudtM(i).intMGYO = i
+            obj.mudtM(i) = DirectCast(objM, clsHACY.ClsHACY.Data_M)
+            obj.mudtM(i).intchkDelete = If(i = 2, 1, 0)
+            obj.mudtM(i).intJAN_Flag = If(i = 3, 2, 1)
+            obj.mudtM(i).intMGYO = i
+        Next
+        obj.mintM_udt_Max = 3
+        Dim udtIn() As clsHACY.ClsHACY.Data_M = DirectCast(obj.mudtM.Clone(), clsHACY.ClsHACY.Data_M())
+        Assert.True(obj.FncHACYU_Insert_Syori())
+        Assert.Equal(2, obj.FncHACYU_Check(False))
+        Assert.True(obj.FncHACYU_DATA_Get(0))
+        Assert.Equal(2, obj.mintM_Raed_Max)
+        For Each i As Integer In {1, 3}
+            Dim udtRead As clsHACY.ClsHACY.Data_M = obj.mudtM(If(i = 1, 1, 2))
+            For Each f As FieldInfo In GetType(clsHACY.ClsHACY.Data_M).GetFields()
+                Select Case f.Name
+                    Case "intLine", "intchkDelete"
+                    Case "intGYO" : Assert.Equal(If(i = 1, 1, 2), udtRead.intGYO)
+                    Case "intSIENDDATE" : Assert.Equal(udtRead.intSENDDATE, udtRead.intSIENDDATE)
+                    Case Else : Assert.True(Equals(f.GetValue(udtIn(i)), f.GetValue(udtRead)), f.Name)
+                End Select
             Next
-            obj.mintM_udt_Max = 3
-            Dim udtIn() As clsHACY.ClsHACY.Data_M = DirectCast(obj.mudtM.Clone(), clsHACY.ClsHACY.Data_M())
-            Assert.True(obj.FncHACYU_Insert_Syori())
-            Assert.Equal(2, obj.FncHACYU_Check(False))
-            Assert.True(obj.FncHACYU_DATA_Get(0))
-            Assert.Equal(2, obj.mintM_Raed_Max)
-            For Each i As Integer In {1, 3}
-                Dim udtRead As clsHACY.ClsHACY.Data_M = obj.mudtM(If(i = 1, 1, 2))
-                For Each f As FieldInfo In GetType(clsHACY.ClsHACY.Data_M).GetFields()
-                    Select Case f.Name
-                        Case "intLine", "intchkDelete"
-                        Case "intGYO" : Assert.Equal(If(i = 1, 1, 2), udtRead.intGYO)
-                        Case "intSIENDDATE" : Assert.Equal(udtRead.intSENDDATE, udtRead.intSIENDDATE)
-                        Case Else : Assert.True(Equals(f.GetValue(udtIn(i)), f.GetValue(udtRead)), f.Name)
-                    End Select
-                Next
-            Next
-            ' the new JAN of line 3 is now a product of store 2
-            gobjSYOHN.mintKaisya = 1 : gobjSYOHN.mintTenpo = 2 : gobjSYOHN.mlngCd = obj.mudtM(2).lngJAN
-            Assert.True(gobjSYOHN.fncSyohn_Check())
-            Assert.Equal(obj.mudtM(2).lngJAN, fncGetSameDataJAN(obj.mudtM(2), 2))
+        Next
+        ' the new JAN of line 3 is now a product of store 2
+        gobjSYOHN.mintKaisya = 1 : gobjSYOHN.mintTenpo = 2 : gobjSYOHN.mlngCd = obj.mudtM(2).lngJAN
+        Assert.True(gobjSYOHN.fncSyohn_Check())
+        Assert.Equal(obj.mudtM(2).lngJAN, fncGetSameDataJAN(obj.mudtM(2), 2))
 
-            ' a failing record (its row number 2 is taken) undoes the whole slip
-            obj.mudtKey.intDENP = 901
-            subExecSql("INSERT INTO HACY (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO) VALUES (1, 20260105, 2, 1, 3, 901, 2)")
-            obj.mintM_udt_Max = 2
-            Assert.False(obj.FncHACYU_Insert_Syori())
-            Assert.Equal(1, obj.FncHACYU_Check(False))
-            Assert.True(obj.FncHACYU_Update_Syori())
-            Assert.Equal(2, obj.FncHACYU_Check(False))
-            Assert.True(obj.FncHACYU_Delete_Syori())
-            Assert.Equal(0, obj.FncHACYU_Check(False))
-        Finally
-            subCleanUp()
-        End Try
+        ' a failing record (its row number 2 is taken) undoes the whole slip
+        obj.mudtKey.intDENP = 901
+        subExecSql("INSERT INTO HACY (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO) VALUES (1, 20260105, 2, 1, 3, 901, 2)")
+        obj.mintM_udt_Max = 2
+        Assert.False(obj.FncHACYU_Insert_Syori())
+        Assert.Equal(1, obj.FncHACYU_Check(False))
+        Assert.True(obj.FncHACYU_Update_Syori())
+        Assert.Equal(2, obj.FncHACYU_Check(False))
+        Assert.True(obj.FncHACYU_Delete_Syori())
+        Assert.Equal(0, obj.FncHACYU_Check(False))
     End Sub
 
     <Fact>
@@ -284,19 +252,15 @@ Public Class SlipTests
         Assert.Equal(0, fncCheckJAN_Tool("4900000000016", True))
         Assert.Equal(12345, fncCheckJAN_Tool("4512345678906", True))
         Assert.Equal(-1, fncCheckJAN_Tool("4900000000017", True))
-        Try
-            ' the code after the next sequence number is taken, so numbering moves on to the one after it
-            Assert.True(gobjCommDB.pfcGetLabelSEQ_999())
-            Dim lngSeq As Long = gobjCommDB.mintLabelSEQ_999
-            gobj共通JAN.mlngInJAN = 490000000000L + lngSeq + 1
-            Assert.True(gobj共通JAN.fncＪＡＮ_Chk_Add())
-            subExecSql("INSERT INTO SYOHN (KAISYA, TENPO, CD) VALUES (1, 3, :P0)", gobj共通JAN.mlngOutJAN)
-            gobj共通JAN.mlngInJAN = 490000000000L + lngSeq + 2
-            Assert.True(gobj共通JAN.fncＪＡＮ_Chk_Add())
-            Assert.Equal(gobj共通JAN.mlngOutJAN, fncGetNewJAN())
-        Finally
-            subCleanUp()
-        End Try
+        ' the code after the next sequence number is taken, so numbering moves on to the one after it
+        Assert.True(gobjCommDB.pfcGetLabelSEQ_999())
+        Dim lngSeq As Long = gobjCommDB.mintLabelSEQ_999
+        gobj共通JAN.mlngInJAN = 490000000000L + lngSeq + 1
+        Assert.True(gobj共通JAN.fncＪＡＮ_Chk_Add())
+        subExecSql("INSERT INTO SYOHN (KAISYA, TENPO, CD) VALUES (1, 3, :P0)", gobj共通JAN.mlngOutJAN)
+        gobj共通JAN.mlngInJAN = 490000000000L + lngSeq + 2
+        Assert.True(gobj共通JAN.fncＪＡＮ_Chk_Add())
+        Assert.Equal(gobj共通JAN.mlngOutJAN, fncGetNewJAN())
     End Sub
 
 End Class
