@@ -7,20 +7,11 @@ Imports MySqlConnector
 Namespace System.Data.OracleClient
 
     Public Class OracleConnection
-        Implements IDisposable
-
         Friend ReadOnly mcnn As New MySqlConnection()
         ' Oracle lets a reader stay open while the next command runs; MariaDB does not, so the
         ' last reader is closed before another command starts.
         Friend mrdOpen As MySqlDataReader
         Private mstrConnectionString As String = ""
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal connectionString As String)
-            Me.ConnectionString = connectionString
-        End Sub
 
         ''' <summary>Oracle form: Data Source=host:port/database;User Id=…;Password=…</summary>
         Public Property ConnectionString As String
@@ -52,12 +43,9 @@ Namespace System.Data.OracleClient
 
         Public Function BeginTransaction() As OracleTransaction
             If mrdOpen IsNot Nothing AndAlso Not mrdOpen.IsClosed Then mrdOpen.Close()
-            Return New OracleTransaction(Me, mcnn.BeginTransaction())
+            Return New OracleTransaction(mcnn.BeginTransaction())
         End Function
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mcnn.Dispose()
-        End Sub
 
         Private Shared Function fncMapConnectionString(ByVal strOracle As String) As String
             Dim builder As New MySqlConnectionStringBuilder()
@@ -94,13 +82,9 @@ Namespace System.Data.OracleClient
     End Class
 
     Public Class OracleTransaction
-        Implements IDisposable
-
         Friend ReadOnly mtrn As MySqlTransaction
-        Public ReadOnly Property Connection As OracleConnection
 
-        Friend Sub New(ByVal cnn As OracleConnection, ByVal trn As MySqlTransaction)
-            Connection = cnn
+        Friend Sub New(ByVal trn As MySqlTransaction)
             mtrn = trn
         End Sub
 
@@ -112,9 +96,6 @@ Namespace System.Data.OracleClient
             mtrn.Rollback()
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mtrn.Dispose()
-        End Sub
     End Class
 
     Public Class OracleParameterCollection
@@ -130,8 +111,6 @@ Namespace System.Data.OracleClient
     End Class
 
     Public Class OracleCommand
-        Implements IDisposable
-
         Public Property CommandText As String = ""
         Public Property Connection As OracleConnection
         Public Property Transaction As OracleTransaction
@@ -163,8 +142,6 @@ Namespace System.Data.OracleClient
             End Using
         End Function
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
 
         ' :NAME outside quoted text becomes @NAME, the form MySqlConnector binds.
         Private Function fncMake() As MySqlCommand
@@ -195,8 +172,6 @@ Namespace System.Data.OracleClient
     End Class
 
     Public Class OracleDataReader
-        Implements IDisposable
-
         Private ReadOnly mrd As MySqlDataReader
 
         Friend Sub New(ByVal rd As MySqlDataReader)
@@ -229,9 +204,6 @@ Namespace System.Data.OracleClient
             mrd.Close()
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mrd.Dispose()
-        End Sub
     End Class
 
 End Namespace
