@@ -4,7 +4,7 @@
 Namespace frmDENP_GET
 
     Public Class mFrmDENP_GET
-        Inherits Form
+        Inherits clsCommDB.frmListBase
 
         '--- 入力 ---
         Public mcnnMate As OracleConnection
@@ -31,23 +31,9 @@ Namespace frmDENP_GET
         Public gintOut伝票番号 As Integer
         Public gintOut仕入先 As Integer
 
-        Private lsvList As New ListView
-        Private btnExit As New Button
-
         Public Sub New()
-            Me.Text = "伝票検索"
-            Me.Size = New Size(900, 480)
-            Me.StartPosition = FormStartPosition.CenterParent
-            Me.FormBorderStyle = FormBorderStyle.FixedDialog
-            Me.MaximizeBox = False
-            Me.MinimizeBox = False
-            Me.KeyPreview = True
+            MyBase.New("伝票検索", New Size(900, 480))
             With lsvList
-                .Dock = DockStyle.Fill
-                .View = View.Details
-                .FullRowSelect = True
-                .MultiSelect = False
-                .HideSelection = False
                 .Columns.Add("区分", 45, HorizontalAlignment.Right)
                 .Columns.Add("処理日付", 90)
                 .Columns.Add("伝票番号", 80, HorizontalAlignment.Right)
@@ -58,13 +44,7 @@ Namespace frmDENP_GET
                 .Columns.Add("数量", 70, HorizontalAlignment.Right)
                 .Columns.Add("行数", 50, HorizontalAlignment.Right)
             End With
-            AddHandler lsvList.DoubleClick, AddressOf lsvList_DoubleClick
-            btnExit.Text = "F1 終了"
-            btnExit.Dock = DockStyle.Bottom
-            btnExit.Height = 30
-            AddHandler btnExit.Click, AddressOf btnExit_Click
-            Me.Controls.Add(lsvList)
-            Me.Controls.Add(btnExit)
+            subAddControls()
         End Sub
 
         Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
@@ -108,10 +88,7 @@ Namespace frmDENP_GET
                 lsvList.Items.Add(itm)
             Loop
             rd.Close()
-            If lsvList.Items.Count > 0 Then
-                lsvList.Items(0).Selected = True
-                lsvList.Items(0).Focused = True
-            End If
+            subSelectFirst()
             Me.Text = "伝票検索 (" & lsvList.Items.Count & "件)"
         End Sub
 
@@ -123,7 +100,7 @@ Namespace frmDENP_GET
             Return objCD.ToString & " " & row("NM").ToString.TrimEnd
         End Function
 
-        Private Sub subChoose()
+        Protected Overrides Sub subChoose()
             If lsvList.SelectedItems.Count = 0 Then Exit Sub
             Dim intKey() As Integer = CType(lsvList.SelectedItems(0).Tag, Integer())
             gintOut区分 = intKey(0)
@@ -132,28 +109,6 @@ Namespace frmDENP_GET
             gintOut伝票番号 = intKey(3)
             gintOut仕入先 = intKey(4)
             gblnOutFlag = True
-            Me.Close()
-        End Sub
-
-        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-            Select Case keyData
-                Case Keys.Escape, Keys.F1
-                    Me.Close()
-                    Return True
-                Case Keys.Enter
-                    If Me.ActiveControl Is lsvList Then
-                        subChoose()
-                        Return True
-                    End If
-            End Select
-            Return MyBase.ProcessCmdKey(msg, keyData)
-        End Function
-
-        Private Sub lsvList_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
-            subChoose()
-        End Sub
-
-        Private Sub btnExit_Click(ByVal sender As Object, ByVal e As EventArgs)
             Me.Close()
         End Sub
 

@@ -5,7 +5,7 @@
 Namespace frmMASTER_GET
 
     Public Class mfrmMASTER_GET
-        Inherits Form
+        Inherits clsCommDB.frmListBase
 
         '--- 入力 ---
         Public mcnnMate As OracleConnection
@@ -31,17 +31,9 @@ Namespace frmMASTER_GET
         Private txtFrom(1) As TextBox
         Private txtTo(1) As TextBox
         Private lblKara(1) As Label
-        Private lsvList As New ListView
-        Private btnExit As New Button
 
         Public Sub New()
-            Me.Text = "マスター検索"
-            Me.Size = New Size(420, 500)
-            Me.StartPosition = FormStartPosition.CenterParent
-            Me.FormBorderStyle = FormBorderStyle.FixedDialog
-            Me.MaximizeBox = False
-            Me.MinimizeBox = False
-            Me.KeyPreview = True
+            MyBase.New("マスター検索", New Size(420, 500))
 
             For i As Integer = 0 To 1
                 lblCond(i) = New Label With {.Location = New Point(8, 6 + i * 28), .Size = New Size(90, 22), .TextAlign = ContentAlignment.MiddleRight}
@@ -53,24 +45,11 @@ Namespace frmMASTER_GET
             pnlCond.Dock = DockStyle.Top
 
             With lsvList
-                .Dock = DockStyle.Fill
-                .View = View.Details
-                .FullRowSelect = True
-                .MultiSelect = False
-                .HideSelection = False
                 .Columns.Add("コード", 100, HorizontalAlignment.Right)
                 .Columns.Add("名称", 270)
             End With
-            AddHandler lsvList.DoubleClick, AddressOf lsvList_DoubleClick
 
-            btnExit.Text = "F1 終了"
-            btnExit.Dock = DockStyle.Bottom
-            btnExit.Height = 30
-            AddHandler btnExit.Click, AddressOf btnExit_Click
-
-            Me.Controls.Add(lsvList)
-            Me.Controls.Add(pnlCond)
-            Me.Controls.Add(btnExit)
+            subAddControls(pnlCond)
         End Sub
 
         ' Every showing starts with no answer and the conditions the caller has just set.
@@ -146,14 +125,11 @@ Namespace frmMASTER_GET
                 lsvList.Items.Add(New ListViewItem(New String() {rd("CD").ToString, rd("NM").ToString}))
             Loop
             rd.Close()
-            If lsvList.Items.Count > 0 Then
-                lsvList.Items(0).Selected = True
-                lsvList.Items(0).Focused = True
-            End If
+            subSelectFirst()
             Me.Text = "マスター検索 (" & lsvList.Items.Count & "件)"
         End Sub
 
-        Private Sub subChoose()
+        Protected Overrides Sub subChoose()
             If lsvList.SelectedItems.Count = 0 Then Exit Sub
             With lsvList.SelectedItems(0)
                 mlngOutCD = CLng(.SubItems(0).Text)
@@ -163,36 +139,19 @@ Namespace frmMASTER_GET
             Me.Close()
         End Sub
 
-        ' Enter chooses the row in the list; in a condition box it moves on, and from the last
-        ' box it lists again with the new range.
-        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-            Select Case keyData
-                Case Keys.Escape, Keys.F1
-                    Me.Close()
-                    Return True
-                Case Keys.Enter
-                    If Me.ActiveControl Is lsvList Then
-                        subChoose()
-                    ElseIf Me.ActiveControl Is txtTo(1) OrElse (Me.ActiveControl Is txtTo(0) AndAlso Not mblnInCond2_Flag) Then
-                        subList()
-                        Me.ActiveControl = lsvList
-                    ElseIf TypeOf Me.ActiveControl Is TextBox Then
-                        Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
-                    Else
-                        Exit Select
-                    End If
-                    Return True
-            End Select
-            Return MyBase.ProcessCmdKey(msg, keyData)
+        ' Enter in the list chooses the row (frmListBase); in a condition box it moves on, and from
+        ' the last box it lists again with the new range.
+        Protected Overrides Function fncEnterOther() As Boolean
+            If Me.ActiveControl Is txtTo(1) OrElse (Me.ActiveControl Is txtTo(0) AndAlso Not mblnInCond2_Flag) Then
+                subList()
+                Me.ActiveControl = lsvList
+            ElseIf TypeOf Me.ActiveControl Is TextBox Then
+                Me.SelectNextControl(Me.ActiveControl, True, True, True, True)
+            Else
+                Return False
+            End If
+            Return True
         End Function
-
-        Private Sub lsvList_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
-            subChoose()
-        End Sub
-
-        Private Sub btnExit_Click(ByVal sender As Object, ByVal e As EventArgs)
-            Me.Close()
-        End Sub
 
     End Class
 

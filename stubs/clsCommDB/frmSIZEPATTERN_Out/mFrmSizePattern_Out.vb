@@ -4,41 +4,21 @@
 Namespace frmSIZEPATTERN_Out
 
     Public Class mFrmSizePattern_Out
-        Inherits Form
+        Inherits clsCommDB.frmListBase
 
         Public mcnnMate As OracleConnection
         Public mintInMode As Integer
         Public mblnOutFlag As Boolean
         Public mlngOutCD As Long
 
-        Private lsvList As New ListView
-        Private btnExit As New Button
-
         Public Sub New()
-            Me.Text = "サイズパターン"
-            Me.Size = New Size(640, 420)
-            Me.StartPosition = FormStartPosition.CenterParent
-            Me.FormBorderStyle = FormBorderStyle.FixedDialog
-            Me.MaximizeBox = False
-            Me.MinimizeBox = False
-            Me.KeyPreview = True
+            MyBase.New("サイズパターン", New Size(640, 420))
             With lsvList
-                .Dock = DockStyle.Fill
-                .View = View.Details
-                .FullRowSelect = True
-                .MultiSelect = False
-                .HideSelection = False
                 .Columns.Add("No", 45, HorizontalAlignment.Right)
                 .Columns.Add("名称", 150)
                 .Columns.Add("サイズ", 420)
             End With
-            AddHandler lsvList.DoubleClick, AddressOf lsvList_DoubleClick
-            btnExit.Text = "F1 終了"
-            btnExit.Dock = DockStyle.Bottom
-            btnExit.Height = 30
-            AddHandler btnExit.Click, AddressOf btnExit_Click
-            Me.Controls.Add(lsvList)
-            Me.Controls.Add(btnExit)
+            subAddControls()
         End Sub
 
         Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
@@ -75,38 +55,13 @@ Namespace frmSIZEPATTERN_Out
                 End If
             Loop
             rd.Close()
-            If lsvList.Items.Count > 0 Then
-                lsvList.Items(0).Selected = True
-                lsvList.Items(0).Focused = True
-            End If
+            subSelectFirst()
         End Sub
 
-        Private Sub subChoose()
+        Protected Overrides Sub subChoose()
             If lsvList.SelectedItems.Count = 0 Then Exit Sub
             mlngOutCD = CLng(lsvList.SelectedItems(0).Tag)
             mblnOutFlag = True
-            Me.Close()
-        End Sub
-
-        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-            Select Case keyData
-                Case Keys.Escape, Keys.F1
-                    Me.Close()
-                    Return True
-                Case Keys.Enter
-                    If Me.ActiveControl Is lsvList Then
-                        subChoose()
-                        Return True
-                    End If
-            End Select
-            Return MyBase.ProcessCmdKey(msg, keyData)
-        End Function
-
-        Private Sub lsvList_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
-            subChoose()
-        End Sub
-
-        Private Sub btnExit_Click(ByVal sender As Object, ByVal e As EventArgs)
             Me.Close()
         End Sub
 
