@@ -20,23 +20,16 @@ Namespace clsBUMON
         ''' <summary>mudtBUMON(0) の会社・コードの部門を mudtBUMON(0) へ取得（無ければFalse）</summary>
         Public Function fnc部門_get() As Boolean
             Dim strSql As String = "select NM, TAXNO, IKUBN, SIRTAX from BUMON where KAISYA = :KAISYA and CD = :CD"
-            Try
-                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mudtBUMON(0).mintKAISYA, "CD", mudtBUMON(0).mintCD).ExecuteReader
-                Dim blnRtn As Boolean = objRd.Read
-                If blnRtn Then
+            Return clsCommDB.fncRowGet(mcnnMate, mobjcommDB, strSql,
+                Function() New Object() {"KAISYA", mudtBUMON(0).mintKAISYA, "CD", mudtBUMON(0).mintCD},
+                Sub(objRd)
                     With mudtBUMON(0)
                         .mstrNM = objRd("NM")
                         .mintTAXNO = objRd("TAXNO")
                         .mintIKUBN = objRd("IKUBN")
                         .mintSIRTAX = objRd("SIRTAX")
                     End With
-                End If
-                objRd.Close()
-                Return blnRtn
-            Catch ex As Exception
-                clsCommDB.subErr(mobjcommDB, strSql, ex)
-                Return False
-            End Try
+                End Sub)
         End Function
 
         Public Function fncSQL_DataTable_Index_Get(ByVal dtb As DataTable) As Boolean

@@ -112,44 +112,21 @@ Namespace clsCommDB
             End Try
         End Function
 
-        Private Function fncScalar(ByVal strSql As String) As Object
-            Dim objCmd As New OracleCommand(strSql, mcnnMate)
-            Return objCmd.ExecuteScalar()
-        End Function
-
         Public Function pfcGetSysdate() As Boolean
-            Dim strSql As String = "select TO_CHAR(SYSDATE, 'YYYYMMDDHH24MISS') from DUAL"
-            Try
-                Dim strNow As String = CStr(fncScalar(strSql))
-                mintSYSDATE = CInt(strNow.Substring(0, 8))
-                mintSYSDATE_Time = CInt(strNow.Substring(8, 6))
-                Return True
-            Catch ex As Exception
-                psbログ出力ERR(mstrPGMID, strSql, ex)
-                Return False
-            End Try
+            Return fncScalarGet(mcnnMate, Me, "select TO_CHAR(SYSDATE, 'YYYYMMDDHH24MISS') from DUAL",
+                Sub(objValue)
+                    Dim strNow As String = CStr(objValue)
+                    mintSYSDATE = CInt(strNow.Substring(0, 8))
+                    mintSYSDATE_Time = CInt(strNow.Substring(8, 6))
+                End Sub)
         End Function
 
         Public Function pfcGetHacyuSEQ_999() As Boolean
-            Dim strSql As String = "select HACYU_SEQ.NEXTVAL from DUAL"
-            Try
-                mintHacyuSEQ_999 = CInt(fncScalar(strSql))
-                Return True
-            Catch ex As Exception
-                psbログ出力ERR(mstrPGMID, strSql, ex)
-                Return False
-            End Try
+            Return fncScalarGet(mcnnMate, Me, "select HACYU_SEQ.NEXTVAL from DUAL", Sub(objValue) mintHacyuSEQ_999 = CInt(objValue))
         End Function
 
         Public Function pfcGetLabelSEQ_999() As Boolean
-            Dim strSql As String = "select LABEL_SEQ.NEXTVAL from DUAL"
-            Try
-                mintLabelSEQ_999 = CLng(fncScalar(strSql))
-                Return True
-            Catch ex As Exception
-                psbログ出力ERR(mstrPGMID, strSql, ex)
-                Return False
-            End Try
+            Return fncScalarGet(mcnnMate, Me, "select LABEL_SEQ.NEXTVAL from DUAL", Sub(objValue) mintLabelSEQ_999 = CLng(objValue))
         End Function
 
         ''' <summary>エラーログ（XmlLOG_PATH の下の PGMID_ERR.log）に１行追記</summary>

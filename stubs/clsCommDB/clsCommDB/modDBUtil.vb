@@ -1,5 +1,6 @@
 ' Stand-in helper for the maker's master classes (part of clsCommDB.dll): command building with
-' :NAME parameters, the CD/NM index load, the error log call and decimal reading.
+' :NAME parameters, the one-row read by key, the scalar read, the CD/NM index load, the shared
+' "log and return False on error" wrapper, the error log call and decimal reading.
 Imports System.Globalization
 
 Namespace clsCommDB
@@ -15,18 +16,50 @@ Namespace clsCommDB
             Return objCmd
         End Function
 
+        ''' <summary>SQL を :NAME パラメータ（fncPrm が返す 名前, 値 の組）で実行し、最初の行があれば subFill に渡す
+        ''' （行が無ければFalse、エラーはログに書いてFalse）</summary>
+        Friend Function fncRowGet(ByVal cnn As OracleConnection, ByVal objCommDB As mclsCommDB, ByVal strSql As String,
+                                  ByVal fncPrm As Func(Of Object()), ByVal subFill As Action(Of OracleDataReader)) As Boolean
+            Return fncTry(objCommDB, strSql,
+                Function()
+                    Dim objRd As OracleDataReader = fncCmd(cnn, strSql, fncPrm()).ExecuteReader
+                    Dim blnRtn As Boolean = objRd.Read
+                    If blnRtn Then subFill(objRd)
+                    objRd.Close()
+                    Return blnRtn
+                End Function)
+        End Function
+
+        ''' <summary>SQL（パラメータ無し）の値を subSet に渡す（エラーはログに書いてFalse）</summary>
+        Friend Function fncScalarGet(ByVal cnn As OracleConnection, ByVal objCommDB As mclsCommDB, ByVal strSql As String,
+                                     ByVal subSet As Action(Of Object)) As Boolean
+            Return fncTry(objCommDB, strSql,
+                Function()
+                    subSet(fncCmd(cnn, strSql).ExecuteScalar())
+                    Return True
+                End Function)
+        End Function
+
         ''' <summary>会社の CD/NM 行で DataTable を作り直す</summary>
         Friend Function fncIndexGet(ByVal cnn As OracleConnection, ByVal objCommDB As mclsCommDB, ByVal strTable As String,
                                     ByVal intKaisya As Integer, ByVal dtb As DataTable) As Boolean
             Dim strSql As String = "select CD, NM from " & strTable & " where KAISYA = :KAISYA order by CD"
+            Return fncTry(objCommDB, strSql,
+                Function()
+                    Dim objRd As OracleDataReader = fncCmd(cnn, strSql, "KAISYA", intKaisya).ExecuteReader
+                    dtb.Rows.Clear()
+                    Do While objRd.Read
+                        dtb.Rows.Add(objRd("CD"), objRd("NM"))
+                    Loop
+                    objRd.Close()
+                    Return True
+                End Function)
+        End Function
+
+        ''' <summary>fncBody を実行して結果を返す（エラーはログに書いてFalse）</summary>
+        Friend Function fncTry(ByVal objCommDB As mclsCommDB, ByVal strSql As String, ByVal fncBody As Func(Of Boolean)) As Boolean
             Try
-                Dim objRd As OracleDataReader = fncCmd(cnn, strSql, "KAISYA", intKaisya).ExecuteReader
-                dtb.Rows.Clear()
-                Do While objRd.Read
-                    dtb.Rows.Add(objRd("CD"), objRd("NM"))
-                Loop
-                objRd.Close()
-                Return True
+                Return fncBody()
             Catch ex As Exception
                 subErr(objCommDB, strSql, ex)
                 Return False

@@ -39,10 +39,9 @@ Namespace clsHINBAN
         Public Function Fnc品番_Get() As Boolean
             Dim strSql As String = "select * from HINBAN where KAISYA = :KAISYA and MAKER = :MAKER and HINBAN = :HINBAN"
             If mudtHINBAN Is Nothing OrElse mudtHINBAN.Length = 0 Then ReDim mudtHINBAN(0)
-            Try
-                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mintKAISYA, "MAKER", mintMAKER, "HINBAN", If(mstrHINBAN, "")).ExecuteReader
-                Dim blnRtn As Boolean = objRd.Read
-                If blnRtn Then
+            Return clsCommDB.fncRowGet(mcnnMate, mobjcommDB, strSql,
+                Function() New Object() {"KAISYA", mintKAISYA, "MAKER", mintMAKER, "HINBAN", If(mstrHINBAN, "")},
+                Sub(objRd)
                     With mudtHINBAN(0)
                         .mintKAISYA = mintKAISYA
                         .mintMAKER = mintMAKER
@@ -67,13 +66,7 @@ Namespace clsHINBAN
                         .mstrCOLOR = objRd("COLOR")
                         .mintSIZEPAT = objRd("SIZEPAT")
                     End With
-                End If
-                objRd.Close()
-                Return blnRtn
-            Catch ex As Exception
-                clsCommDB.subErr(mobjcommDB, strSql, ex)
-                Return False
-            End Try
+                End Sub)
         End Function
     End Class
 

@@ -22,10 +22,9 @@ Namespace clsSIIRE
         ''' <summary>mudtSIIRE(0) の会社・コードの仕入先を mudtSIIRE(0) へ取得（無ければFalse）</summary>
         Public Function fnc仕入先_get() As Boolean
             Dim strSql As String = "select NM, SOUGAKU, TAXKUBN, TAXCOMP, HAKUBN, HAHOU from SIIRE where KAISYA = :KAISYA and CD = :CD"
-            Try
-                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mudtSIIRE(0).mintKAISYA, "CD", mudtSIIRE(0).mintCD).ExecuteReader
-                Dim blnRtn As Boolean = objRd.Read
-                If blnRtn Then
+            Return clsCommDB.fncRowGet(mcnnMate, mobjcommDB, strSql,
+                Function() New Object() {"KAISYA", mudtSIIRE(0).mintKAISYA, "CD", mudtSIIRE(0).mintCD},
+                Sub(objRd)
                     With mudtSIIRE(0)
                         .mstrNM = objRd("NM")
                         .mintSOUGAKU = objRd("SOUGAKU")
@@ -34,13 +33,7 @@ Namespace clsSIIRE
                         .mintHAKUBN = objRd("HAKUBN")
                         .mintHAHOU = objRd("HAHOU")
                     End With
-                End If
-                objRd.Close()
-                Return blnRtn
-            Catch ex As Exception
-                clsCommDB.subErr(mobjcommDB, strSql, ex)
-                Return False
-            End Try
+                End Sub)
         End Function
 
         Public Function fncSQL_DataTable_Index_Get(ByVal dtb As DataTable) As Boolean

@@ -21,22 +21,15 @@ Namespace clsSYSTM
         ''' <summary>mudtSYSTM(0) の会社のシステムマスターを mudtSYSTM(0) へ取得（無ければFalse）</summary>
         Public Function fncシステム_get() As Boolean
             Dim strSql As String = "select NM, HASU, HADENGYO from SYSTM where KAISYA = :KAISYA"
-            Try
-                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mudtSYSTM(0).mintKAISYA).ExecuteReader
-                Dim blnRtn As Boolean = objRd.Read
-                If blnRtn Then
+            Return clsCommDB.fncRowGet(mcnnMate, mobjcommDB, strSql,
+                Function() New Object() {"KAISYA", mudtSYSTM(0).mintKAISYA},
+                Sub(objRd)
                     With mudtSYSTM(0)
                         .mstrNM = objRd("NM")
                         .mintHASU = objRd("HASU")
                         .mintHADENGYO = objRd("HADENGYO")
                     End With
-                End If
-                objRd.Close()
-                Return blnRtn
-            Catch ex As Exception
-                clsCommDB.subErr(mobjcommDB, strSql, ex)
-                Return False
-            End Try
+                End Sub)
         End Function
     End Class
 

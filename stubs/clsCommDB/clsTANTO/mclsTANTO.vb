@@ -17,20 +17,13 @@ Namespace clsTANTO
             mstrTANTO_Name = ""
             mintLevel = 0
             mintPassWord = 0
-            Try
-                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mintKAISYA, "CD", mlngCD).ExecuteReader
-                Dim blnRtn As Boolean = objRd.Read
-                If blnRtn Then
+            Return clsCommDB.fncRowGet(mcnnMate, mobjcommDB, strSql,
+                Function() New Object() {"KAISYA", mintKAISYA, "CD", mlngCD},
+                Sub(objRd)
                     mstrTANTO_Name = objRd("NM")
                     mintLevel = objRd("TLEVEL")
                     mintPassWord = objRd("PASSWORD")
-                End If
-                objRd.Close()
-                Return blnRtn
-            Catch ex As Exception
-                clsCommDB.subErr(mobjcommDB, strSql, ex)
-                Return False
-            End Try
+                End Sub)
         End Function
 
         Public Function fncSQL_DataTable_Index_Get(ByVal dtb As DataTable) As Boolean

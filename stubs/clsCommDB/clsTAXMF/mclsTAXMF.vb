@@ -26,10 +26,9 @@ Namespace clsTAXMF
             mdecRITU1 = 0
             mdecRITU2 = 0
             If mudtTAXMF Is Nothing OrElse mudtTAXMF.Length = 0 Then ReDim mudtTAXMF(0)
-            Try
-                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mintKAISYA, "CD", mintCD).ExecuteReader
-                Dim blnRtn As Boolean = objRd.Read
-                If blnRtn Then
+            Return clsCommDB.fncRowGet(mcnnMate, mobjcommDB, strSql,
+                Function() New Object() {"KAISYA", mintKAISYA, "CD", mintCD},
+                Sub(objRd)
                     mdecRITU1 = clsCommDB.fncDec(objRd("RITU1"))
                     mdecRITU2 = clsCommDB.fncDec(objRd("RITU2"))
                     With mudtTAXMF(0)
@@ -40,13 +39,7 @@ Namespace clsTAXMF
                         .mdecRITU2 = mdecRITU2
                         .mintZDATE = objRd("ZDATE")
                     End With
-                End If
-                objRd.Close()
-                Return blnRtn
-            Catch ex As Exception
-                clsCommDB.subErr(mobjcommDB, strSql, ex)
-                Return False
-            End Try
+                End Sub)
         End Function
     End Class
 
