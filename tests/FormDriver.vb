@@ -105,6 +105,25 @@ Friend Module FormDriver
         Return frm.IsDisposed
     End Function
 
+    ''' <summary>A new slip: supplier 1, brand 1 (consignment when blnItaku), Enter on the empty slip number.</summary>
+    Friend Function fncNewSlip(Optional ByVal blnItaku As Boolean = False) As frmYA0209
+        Dim frm As frmYA0209 = fncStart()
+        frm.chkItaku.Checked = blnItaku
+        frm.txtSiire.Text = "1"
+        frm.txtBland.Text = "1"
+        frm.txtDenp.Focus()
+        subKeyDown(frm.txtDenp, Keys.Enter)
+        Return frm
+    End Function
+
+    ''' <summary>Goes to cell strKey of the active grid line, types strText there and presses Enter.</summary>
+    Friend Sub subType(ByVal frm As frmYA0209, ByVal strKey As String, ByVal strText As String)
+        frm.mrsMEISAI.ActiveCellKey = strKey
+        Assert.Equal(strKey, frm.mrsMEISAI.ActiveCellKey)
+        frm.mrsMEISAI.ActiveCell.Text = strText
+        subKeyDown(frm.mrsMEISAI, Keys.Enter)
+    End Sub
+
     ''' <summary>Closes the main window if it is open.</summary>
     Friend Sub subClose()
         Dim frm As frmYA0209 = YA0209.My.MyProject.Forms.m_frmYA0209

@@ -5,25 +5,6 @@ Imports YA0209.modYA0209
 ''' <summary>The slip header boxes and the detail grid as a clerk types them (new slips).</summary>
 Public Class GridTypingTests
 
-    ''' <summary>Starts the main window, fills supplier 1 and the brand and presses Enter on the empty slip number.</summary>
-    Private Function fncNewSlip(Optional ByVal blnItaku As Boolean = False) As frmYA0209
-        Dim frm As frmYA0209 = fncStart()
-        frm.chkItaku.Checked = blnItaku
-        frm.txtSiire.Text = "1"
-        frm.txtBland.Text = "1"
-        frm.txtDenp.Focus()
-        subKeyDown(frm.txtDenp, Keys.Enter)
-        Return frm
-    End Function
-
-    ''' <summary>Goes to cell strKey of the active line, types strText there and presses Enter.</summary>
-    Private Sub subType(ByVal frm As frmYA0209, ByVal strKey As String, ByVal strText As String)
-        frm.mrsMEISAI.ActiveCellKey = strKey
-        Assert.Equal(strKey, frm.mrsMEISAI.ActiveCellKey)
-        frm.mrsMEISAI.ActiveCell.Text = strText
-        subKeyDown(frm.mrsMEISAI, Keys.Enter)
-    End Sub
-
     Private Function fncKosu(ByVal mrs As MultiRowSheet, ByVal intRow As Integer) As Decimal()
         Return Enumerable.Range(1, 10).Select(Function(i) CDec(mrs(intRow, "SIZE" & i.ToString("00") & "_KOSU").Value)).ToArray()
     End Function

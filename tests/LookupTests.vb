@@ -11,16 +11,6 @@ Public Class LookupTests
         subPump(100)
     End Sub
 
-    ''' <summary>A new slip with supplier 1 and brand 1: Enter on the slip number opens the grid.</summary>
-    Private Shared Function fncNewSlip() As frmYA0209
-        Dim frm As frmYA0209 = fncStart()
-        frm.txtSiire.Text = "1"
-        frm.txtBland.Text = "1"
-        subKeyDown(frm.txtDenp, Keys.Enter)
-        Assert.Equal(1, frm.mrsMEISAI.MaxMRows)
-        Return frm
-    End Function
-
     ''' <summary>Double-clicks the grid cell strKey of the first line where the user would.</summary>
     Private Shared Sub subDoubleClickCell(ByVal frm As frmYA0209, ByVal strKey As String)
         frm.mrsMEISAI.ActiveCellKey = strKey

@@ -28,14 +28,6 @@ Public Class SlipTests
         subExecSql("DELETE FROM SYOHN WHERE CD <> :P0", 4900000000016)
     End Sub
 
-    ''' <summary>Types a value into a cell of the active grid line and leaves it as Enter does.</summary>
-    Private Shared Sub subCell(ByVal frm As frmYA0209, ByVal strKey As String, ByVal strText As String)
-        frm.mrsMEISAI.ActiveCellKey = strKey
-        Assert.Equal(strKey, frm.mrsMEISAI.ActiveCellKey)
-        frm.mrsMEISAI.ActiveCell.Text = strText
-        frm.mrsMEISAI.KeyAction(MKeyAction.NextRow)
-    End Sub
-
     ''' <summary>Moves on with Enter until grid line intRow is active.</summary>
     Private Shared Sub subToRow(ByVal frm As frmYA0209, ByVal intRow As Integer)
         For n As Integer = 1 To 30
@@ -52,13 +44,13 @@ Public Class SlipTests
         frm.txt掛率.Text = "50"
         subKeyDown(frm.txtDenp, Keys.Enter)
         Dim intDenp As Integer = CInt(frm.txtDenp.Text)
-        subCell(frm, "HINBAN", "BS-1001")
-        subCell(frm, "COLOR", "1")
-        subCell(frm, "SIZE01_KOSU", "2")
-        subCell(frm, "SIZE02_KOSU", "3")
+        subType(frm, "HINBAN", "BS-1001")
+        subType(frm, "COLOR", "1")
+        subType(frm, "SIZE01_KOSU", "2")
+        subType(frm, "SIZE02_KOSU", "3")
         subToRow(frm, 1)
-        subCell(frm, "HINBAN", "BS-3001")
-        subCell(frm, "SIZE01_KOSU", "4")
+        subType(frm, "HINBAN", "BS-3001")
+        subType(frm, "SIZE01_KOSU", "4")
         Assert.Equal("9", frm.lblTkosu.Text)
         frm.CntFP.cntFkey_Down_Chk(12)
         subPump()
@@ -119,7 +111,7 @@ Public Class SlipTests
                      Assert.Equal({"9", "16,250", "32,500"}, {frm.lblTkosu.Text, frm.lblTDkei.Text, frm.lblTUkei.Text})
                      Assert.Equal(Format(Today, "yyyy/MM/dd"), frm.txtNDate.Text)
 
-                     subCell(frm, "SIZE01_KOSU", "5")
+                     subType(frm, "SIZE01_KOSU", "5")
                      subToRow(frm, 1)
                      frm.mrsMEISAI.ActiveCellKey = "chkDelete"
                      subKeyDown(frm.mrsMEISAI, Keys.Space)
