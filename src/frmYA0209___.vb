@@ -205,7 +205,7 @@ Public Class frmYA0209_設定
             Call subSetComboBox(mcboInit(intCounter), gudt項目Data(intCounter).intInit)
 
             Dim iBuf As Integer
-            iBuf = fncCheck_CInt(gudt項目Data(intCounter).strNewSet.Trim())
+            If intCounter <= 4 Then iBuf = fncCheck_CInt(gudt項目Data(intCounter).strNewSet.Trim())
 
             Select Case intCounter
 

@@ -87,6 +87,7 @@ Public Class SettingsTests
                                                       Next
                                                       dlg.cmbUse2.SelectedIndex = 1
                                                       dlg.txtValue9.Text = "50"
+                                                      dlg.txtValue7.Text = "TEST"
                                                       dlg.rbn6.Checked = True
                                                       dlg.CntFP.cntFkey_Down_Chk(12)
                                                   End Sub)
@@ -99,6 +100,7 @@ Public Class SettingsTests
                          ' staff defaults, which the form shows from the common settings).
                          udtExpected(3).intLevel = 0
                          udtExpected(10).strNewSet = "50"
+                         udtExpected(8).strNewSet = "TEST"
                          udtExpected(6).intFocus = 0
                          udtExpected(7).intFocus = 1
                          udtExpected(5).strNewSet = gintIni店舗.ToString
@@ -112,7 +114,15 @@ Public Class SettingsTests
                          frm = fncStart()
                          Assert.Equal(udtExpected, gudt項目Data)
                          Assert.False(frm.chkItaku.Visible)
-                         Assert.Equal("50", frm.txt掛率.Text)
+                         Assert.Equal({"50", "TEST"}, {frm.txt掛率.Text, frm.txtBiko.Text})
+                         ' the settings open again over the text default
+                         gsubDialog = AddressOf subAnswer
+                         Dim strRow7 As String = ""
+                         subSettings(frm, "9999", Sub(dlg)
+                                                      strRow7 = fncRow(dlg, 7)
+                                                      dlg.CntFP.cntFkey_Down_Chk(1)
+                                                  End Sub)
+                         Assert.Equal("する|する|TEST|False", strRow7)
                          subClose()
                      End Sub)
         Finally
