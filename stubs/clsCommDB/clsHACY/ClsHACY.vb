@@ -1,5 +1,6 @@
 ' Stand-in for clsHACY.ClsHACY (the maker's order-slip class, table HACY: one record per slip line
-' MGYO and size position MPOS; a new JAN (intJAN_Flag 2) is registered in SYOHN).
+' MGYO and size position MPOS; a new JAN (intJAN_Flag 2) is registered in SYOHN; a change updates the stored records by GYO).
+Imports System.Linq
 Imports System.Reflection
 
 Namespace clsHACY
@@ -175,7 +176,7 @@ Namespace clsHACY
             Return fncWrite(False, True)
         End Function
 
-        ''' <summary>伝票のレコードを mudtM(1…mintM_udt_Max) で置き換える</summary>
+        ''' <summary>mudtM(1…mintM_udt_Max) で伝票を更新: GYO > 0 は保存済みレコードを更新（削除行は削除）、GYO = 0 は最大 GYO の次で追加</summary>
         Public Function FncHACYU_Update_Syori() As Boolean
             Return fncWrite(True, True)
         End Function
@@ -184,13 +185,14 @@ Namespace clsHACY
             Return fncWrite(True, False)
         End Function
 
-        ''' <summary>１トランザクションで 伝票の削除（blnDelete）と mudtM の登録（blnInsert、削除行は除く）、新規JANの商品登録</summary>
+        ''' <summary>１トランザクションで 伝票の削除（blnDelete のみ）、mudtM の登録（blnInsert のみ、削除行は除く）か更新（両方）、新規JANの商品登録</summary>
         Private Function fncWrite(ByVal blnDelete As Boolean, ByVal blnInsert As Boolean) As Boolean
             Dim strSql As String = ""
             Dim trn As OracleTransaction = Nothing
+            Dim blnUpdate As Boolean = blnDelete AndAlso blnInsert
             Try
                 trn = mcnnMate.BeginTransaction
-                If blnDelete Then
+                If blnDelete AndAlso Not blnUpdate Then
                     strSql = "delete from HACY" & C_KEY
                     fncCmd(strSql, trn).ExecuteNonQuery()
                 End If
@@ -200,17 +202,34 @@ Namespace clsHACY
                         ", PGMID, INDATE, INTIME, INTANTO, INTNMTNO) values (:KAISYA, :S_DATE, :TENPO, :KUBN, :SIIRE, :DENP, :" &
                         String.Join(", :", mdicCol.Keys) &
                         ", :PGMID, TO_CHAR(SYSDATE, 'YYYYMMDD'), TO_CHAR(SYSDATE, 'HH24MISS'), :INTANTO, :INTNMTNO)"
+                    ' 更新は 登録時の発注区分・発注方法・メモ２・登録日時・登録者を残す
+                    Dim strSql更新 As String = "update HACY set " &
+                        String.Join(", ", mdicCol.Keys.Except({"GYO", "HAKUBN", "HAHOU", "MEMO2"}).Select(Function(k) k & " = :" & k)) &
+                        ", PGMID = :PGMID" & C_KEY & " and GYO = :GYO"
                     Dim intTenpoSyohn As Integer = fncSyohnTenpo(trn)
                     Dim intGYO As Integer = 0
+                    If blnUpdate Then
+                        strSql = "select NVL(MAX(GYO), 0) from HACY" & C_KEY
+                        intGYO = CInt(fncCmd(strSql, trn).ExecuteScalar)
+                    End If
                     For i As Integer = 1 To mintM_udt_Max
-                        If mudtM(i).intchkDelete = 1 Then Continue For
+                        Dim intGYO保存 As Integer = If(blnUpdate, mudtM(i).intGYO, 0)
+                        If mudtM(i).intchkDelete = 1 Then
+                            If intGYO保存 > 0 Then
+                                strSql = "delete from HACY" & C_KEY & " and GYO = :GYO"
+                                Dim objDel As OracleCommand = fncCmd(strSql, trn)
+                                objDel.Parameters.AddWithValue("GYO", intGYO保存)
+                                objDel.ExecuteNonQuery()
+                            End If
+                            Continue For
+                        End If
                         Dim objM As ValueType = mudtM(i)
-                        intGYO += 1
-                        strSql = strSql追加
+                        If intGYO保存 = 0 Then intGYO += 1
+                        strSql = If(intGYO保存 > 0, strSql更新, strSql追加)
                         Dim objCmd As OracleCommand = fncCmd(strSql, trn)
                         For Each kv As KeyValuePair(Of String, FieldInfo) In mdicCol
                             Dim objValue As Object = kv.Value.GetValue(objM)
-                            If kv.Key = "GYO" Then objValue = intGYO
+                            If kv.Key = "GYO" Then objValue = If(intGYO保存 > 0, intGYO保存, intGYO)
                             If kv.Key = "MEMO1" AndAlso intGYO = 1 Then objValue = mudtM(1).strMEMO1
                             If objValue Is Nothing Then objValue = ""
                             objCmd.Parameters.AddWithValue(kv.Key, objValue)
