@@ -1,7 +1,7 @@
 -- YA0209 base data (stands in for the company's master data): company 1 with the plainest masters
 -- the program needs to start and to try every job. Loaded after schema.sql with sql_mode ORACLE.
 
-INSERT INTO SYSTM (KAISYA, NM, HASU, HADENGYO) VALUES (1, 'ウェルボーロ商事', 0, 50);
+INSERT INTO SYSTM (KAISYA, NM, HASU, HADENGYO) VALUES (1, 'サンプル商事', 0, 50);
 
 -- name master 999: parameters
 --  40 products per store (0) or shared (1), 48 JAN header (VALUE1 two digits), 49 colour name type,

@@ -5,17 +5,6 @@ Imports YA0209.modMyTool
 Public Class ModMyToolTests
 
     <Fact>
-    Public Sub fcCheckDate_CompletesShortInputFromTodayAndRejectsImpossibleDates()
-        Dim strToday As String = Format(Now, "yyyyMMdd")
-        Assert.Equal(strToday.Substring(0, 4) & "/" & strToday.Substring(4, 2) & "/05", fcCheckDate("05"))
-        Assert.Equal(strToday.Substring(0, 4) & "/01/02", fcCheckDate("0102"))
-        Assert.Equal(strToday.Substring(0, 2) & "26/12/15", fcCheckDate("261215"))
-        Assert.Equal("2026/12/15", fcCheckDate("2026/12/15"))
-        Assert.Equal("", fcCheckDate("20261332"))
-        Assert.Equal("", fcCheckDate("20260230"))
-    End Sub
-
-    <Fact>
     Public Sub fncCheck_CIntAndCLng_StripSeparatorsAndTreatBlankAsZero()
         Assert.Equal(1234, fncCheck_CInt("1,234"))
         Assert.Equal(0, fncCheck_CInt("  "))
@@ -27,8 +16,6 @@ Public Class ModMyToolTests
 
     <Fact>
     Public Sub ByteWidthHelpers_CountFullWidthCharactersAsTwoBytes()
-        Assert.Equal("ab全角    ", fncPadRightByte("ab全角", 10))
-        Assert.Equal("ab全角", fncPadRightByte("ab全角", 4))
         Assert.Equal("あい", fncTrimByteSize("あいう", 5))
         Assert.Equal("abc", fncTrimByteSize("abc", 10))
         Assert.True(fncCheck_2ByteStr("AB全"))

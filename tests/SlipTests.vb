@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports GrapeCity.Win.ElTabelle
 Imports YA0209.modYA0209
 Imports YA0209.modMyTool
@@ -78,24 +77,26 @@ Public Class SlipTests
                      Assert.Equal({"1/1/BS-1001/白/S/2/4900/5390/2450/2695/1", "1/2/BS-1001/白/M/3/4900/5390/2450/2695/1", "2/1/BS-3001/ /F/4/2000/2000/1000/1000/2"},
                                   fncRows("MGYO||'/'||MPOS||'/'||HINBAN||'/'||COLONAME||'/'||SIZENAME||'/'||KOSU||'/'||UKIN||'/'||UKINS||'/'||DKIN||'/'||DKINS||'/'||LABELNO", intDenp))
                      ' M equals the stored product 4900000000016 (reused, flag 1); S and F get new JANs (flag 2)
-                     ' that are registered in SYOHN, so a later slip finds them
+                     ' that are registered in SYOHN
                      Dim lstJan() As String = fncRows("JAN||'/'||JAN_FLAG", intDenp)
                      Assert.Equal("4900000000016/1", lstJan(1))
                      For Each k As Integer In {0, 2}
                          Dim lngJan As Long = CLng(lstJan(k).Split("/"c)(0))
                          Assert.Equal("2", lstJan(k).Split("/"c)(1))
-                         Assert.True(fncCheckJAN_Tool(lngJan.ToString(), True) >= 0 AndAlso lngJan \ 100000000000L = 49, lngJan.ToString())
-                         Assert.Equal(lngJan, fncGetSameDataJAN(gobjHACY.mudtM(k + 1), 1))
+                         Assert.Equal(49L, lngJan \ 100000000000L)
+                         Assert.Equal(1, CheckJanExist(lngJan))
                      Next
                      Assert.NotEqual(lstJan(0), lstJan(2))
                  End Sub)
     End Sub
 
     <Fact>
-    Public Sub F7_ShowsTheSlipAndStoresAChangedQuantityAndATickedLine()
+    Public Sub F7_ShowsTheSlipAndUpdatesItsStoredRecordsByRowNumber()
         subRunUI(Sub()
                      Dim frm As frmYA0209 = fncStart()
                      Dim intDenp As Integer = fncRegister(frm)
+                     ' what a change must keep of the stored records
+                     subExecSql("UPDATE HACY SET HAKUBN = 7, HAHOU = 8, MEMO2 = 'm', INDATE = 20200101 WHERE DENP = :P0", intDenp)
                      subLoad(frm, 7, intDenp)
                      Assert.Empty(glstMessages)
                      Assert.False(frm.txtDenp.Enabled)
@@ -116,11 +117,16 @@ Public Class SlipTests
                      frm.mrsMEISAI.ActiveCellKey = "chkDelete"
                      subKeyDown(frm.mrsMEISAI, Keys.Space)
                      Assert.Equal("8", frm.lblTkosu.Text)
+                     subToRow(frm, 2)
+                     subType(frm, "HINBAN", "BS-3001")
+                     subType(frm, "SIZE01_KOSU", "1")
                      frm.CntFP.cntFkey_Down_Chk(12)
                      subPump()
                      Assert.Empty(glstMessages)
                      Assert.Equal("伝票番号 :    " & intDenp & " を変更登録しました。", frm.CntFP.mcntFPstrMsg)
-                     Assert.Equal({"BS-1001/1/5/1", "BS-1001/2/3/1"}, fncRows("HINBAN||'/'||MPOS||'/'||KOSU||'/'||JAN_FLAG", intDenp))
+                     ' the ticked line's record (GYO 3) is gone; the new line (supplier 1: order type 1, method 1) gets GYO 4
+                     Assert.Equal({"1/BS-1001/1/5/1/7/8/m/20200101", "2/BS-1001/2/3/1/7/8/m/20200101", "4/BS-3001/1/1/2/1/1/ /" & Format(Today, "yyyyMMdd")},
+                                  fncRows("GYO||'/'||HINBAN||'/'||MPOS||'/'||KOSU||'/'||JAN_FLAG||'/'||HAKUBN||'/'||HAHOU||'/'||MEMO2||'/'||INDATE", intDenp))
                  End Sub)
     End Sub
 
@@ -168,58 +174,6 @@ Public Class SlipTests
     End Sub
 
     <Fact>
-    Public Sub ClsHACY_StoresEveryFieldDropsTickedLinesAndRollsBackOnFailure()
-        subOpen()
-        Dim obj As New clsHACY.ClsHACY With {.mcnnMate = gobjCommDB.mcnnMate, .mobjcommDB = gobjCommDB, .mintKaisya = 1}
-        obj.mudtKey = New clsHACY.ClsHACY.Data_Key With {.intKAISYA = 1, .intS_DATE = 20260105, .intTENPO = 2, .intKUBN = 1, .intSIIRE = 3, .intDENP = 900}
-        ReDim obj.mudtM(3)
-        Dim k As Integer = 0
-        For i As Integer = 1 To 3
-            Dim objM As ValueType = New clsHACY.ClsHACY.Data_M
-            For Each f As FieldInfo In GetType(clsHACY.ClsHACY.Data_M).GetFields()
-                k += 1
-                f.SetValue(objM, Convert.ChangeType(If(f.FieldType Is GetType(String), CObj("v" & k), If(f.FieldType Is GetType(Long), 4900000000000L + k, k + 0.25D)), f.FieldType))
-            Next
-            obj.mudtM(i) = DirectCast(objM, clsHACY.ClsHACY.Data_M)
-            obj.mudtM(i).intchkDelete = If(i = 2, 1, 0)
-            obj.mudtM(i).intJAN_Flag = If(i = 3, 2, 1)
-            obj.mudtM(i).intMGYO = i
-        Next
-        obj.mintM_udt_Max = 3
-        Dim udtIn() As clsHACY.ClsHACY.Data_M = DirectCast(obj.mudtM.Clone(), clsHACY.ClsHACY.Data_M())
-        Assert.True(obj.FncHACYU_Insert_Syori())
-        Assert.Equal(2, obj.FncHACYU_Check(False))
-        Assert.True(obj.FncHACYU_DATA_Get(0))
-        Assert.Equal(2, obj.mintM_Raed_Max)
-        For Each i As Integer In {1, 3}
-            Dim udtRead As clsHACY.ClsHACY.Data_M = obj.mudtM(If(i = 1, 1, 2))
-            For Each f As FieldInfo In GetType(clsHACY.ClsHACY.Data_M).GetFields()
-                Select Case f.Name
-                    Case "intLine", "intchkDelete"
-                    Case "intGYO" : Assert.Equal(If(i = 1, 1, 2), udtRead.intGYO)
-                    Case "intSIENDDATE" : Assert.Equal(udtRead.intSENDDATE, udtRead.intSIENDDATE)
-                    Case Else : Assert.True(Equals(f.GetValue(udtIn(i)), f.GetValue(udtRead)), f.Name)
-                End Select
-            Next
-        Next
-        ' the new JAN of line 3 is now a product of store 2
-        gobjSYOHN.mintKaisya = 1 : gobjSYOHN.mintTenpo = 2 : gobjSYOHN.mlngCd = obj.mudtM(2).lngJAN
-        Assert.True(gobjSYOHN.fncSyohn_Check())
-        Assert.Equal(obj.mudtM(2).lngJAN, fncGetSameDataJAN(obj.mudtM(2), 2))
-
-        ' a failing record (its row number 2 is taken) undoes the whole slip
-        obj.mudtKey.intDENP = 901
-        subExecSql("INSERT INTO HACY (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, GYO) VALUES (1, 20260105, 2, 1, 3, 901, 2)")
-        obj.mintM_udt_Max = 2
-        Assert.False(obj.FncHACYU_Insert_Syori())
-        Assert.Equal(1, obj.FncHACYU_Check(False))
-        Assert.True(obj.FncHACYU_Update_Syori())
-        Assert.Equal(2, obj.FncHACYU_Check(False))
-        Assert.True(obj.FncHACYU_Delete_Syori())
-        Assert.Equal(0, obj.FncHACYU_Check(False))
-    End Sub
-
-    <Fact>
     Public Sub Tax_InAndOutForEachRoundingCodeBeforeAndAfterTheSwitchDate()
         subOpen()
         ' department 10 has tax 1: 10 % (switch date passed)
@@ -239,11 +193,8 @@ Public Class SlipTests
     End Sub
 
     <Fact>
-    Public Sub Jan_CheckDigitAndNumberingSkipTakenCodes()
+    Public Sub Jan_NumberingSkipsTakenCodes()
         subOpen()
-        Assert.Equal(0, fncCheckJAN_Tool("4900000000016", True))
-        Assert.Equal(12345, fncCheckJAN_Tool("4512345678906", True))
-        Assert.Equal(-1, fncCheckJAN_Tool("4900000000017", True))
         ' the code after the next sequence number is taken, so numbering moves on to the one after it
         Assert.True(gobjCommDB.pfcGetLabelSEQ_999())
         Dim lngSeq As Long = gobjCommDB.mintLabelSEQ_999

@@ -10,7 +10,6 @@ Namespace GrapeCity.Win.ElTabelle
         Friend ReadOnly Sheet As MultiRowSheet
         Friend ReadOnly Idx As Integer
         Friend mValue As Object
-        Friend mFore As Color = Color.Empty
         Friend mBack As Color = Color.Empty
         Private mCanActivate As Object            ' Nothing: as the template says
         Private mEnabled As Boolean = True
@@ -76,16 +75,6 @@ Namespace GrapeCity.Win.ElTabelle
             End Get
             Set(ByVal v As Color)
                 mBack = v
-                Sheet.CellChanged(Me)
-            End Set
-        End Property
-
-        Public Property ForeColor() As Color
-            Get
-                Return If(mFore.IsEmpty, T.ForeColor, mFore)
-            End Get
-            Set(ByVal v As Color)
-                mFore = v
                 Sheet.CellChanged(Me)
             End Set
         End Property

@@ -10,7 +10,6 @@ Namespace GrapeCity.Win.ElTabelle
         Implements ISupportInitialize
 
         Friend Tpl As New Global.GrapeCity.Win.ElTabelle.Template
-        Private mData As TemplateData
         Private ReadOnly Rows As New List(Of MRowData)
         Private ActRow As Integer = -1
         Private ActIdx As Integer = -1
@@ -69,12 +68,8 @@ Namespace GrapeCity.Win.ElTabelle
         End Sub
 
 #Region "Properties"
-        Public Property Data() As TemplateData
-            Get
-                Return mData
-            End Get
+        Public WriteOnly Property Data() As TemplateData
             Set(ByVal v As TemplateData)
-                mData = v
                 Template = v
             End Set
         End Property
@@ -646,7 +641,7 @@ Namespace GrapeCity.Win.ElTabelle
 
         Private Function ForeOf(ByVal c As Cell) As Color
             If Not c.Enabled Then Return SystemColors.GrayText
-            Return c.ForeColor
+            Return c.T.ForeColor
         End Function
 
         Private Function LineColor(ByVal r As Integer) As Color

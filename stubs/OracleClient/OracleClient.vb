@@ -104,10 +104,6 @@ Namespace System.Data.OracleClient
         Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
             mlst.Add(New KeyValuePair(Of String, Object)(parameterName.TrimStart(":"c), If(value, DBNull.Value)))
         End Sub
-
-        Public Sub Clear()
-            mlst.Clear()
-        End Sub
     End Class
 
     Public Class OracleCommand

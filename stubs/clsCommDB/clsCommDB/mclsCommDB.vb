@@ -12,8 +12,8 @@ Namespace clsCommDB
         Public gTypeString As System.Type = GetType(String)
     End Module
 
-    ''' <summary>共通設定ファイル INI\MATE_初期設定.xml の内容</summary>
-    <XmlRoot("MATE_初期設定")>
+    ''' <summary>共通設定ファイル INI\共通初期設定.xml の内容</summary>
+    <XmlRoot("共通初期設定")>
     Public Class Xml初期設定Data
         Public Xml会社 As String
         Public Xml店舗 As String
@@ -55,7 +55,7 @@ Namespace clsCommDB
 
     Public Class mclsCommDB
 
-        Public Const C_INI_FILE As String = "MATE_初期設定.xml"
+        Public Const C_INI_FILE As String = "共通初期設定.xml"
 
         Public mcnnMate As OracleConnection
         Public mstrPATH As String = ""

@@ -3,9 +3,6 @@ Namespace clsHINBAN
 
     Public Class mclsHINBAN
         Public Structure Data
-            Public mintKAISYA As Integer
-            Public mintMAKER As Integer
-            Public mstrHINBAN As String
             Public mstrHINBAN_Nm As String
             Public mintKISETU As Integer
             Public mintITEM As Integer          '部門
@@ -43,9 +40,6 @@ Namespace clsHINBAN
                 Function() New Object() {"KAISYA", mintKAISYA, "MAKER", mintMAKER, "HINBAN", If(mstrHINBAN, "")},
                 Sub(objRd)
                     With mudtHINBAN(0)
-                        .mintKAISYA = mintKAISYA
-                        .mintMAKER = mintMAKER
-                        .mstrHINBAN = objRd("HINBAN")
                         .mstrHINBAN_Nm = objRd("NM")
                         .mintKISETU = objRd("KISETU")
                         .mintITEM = objRd("ITEM")

@@ -7,7 +7,6 @@ Namespace clsSNAME
             Public mintKAISYA As Integer
             Public mintMAIN As Integer
             Public mlngSUB As Long
-            Public mstrNM As String
             Public mdecVALUE1 As Decimal
             Public mdecVALUE2 As Decimal
         End Structure
@@ -24,17 +23,15 @@ Namespace clsSNAME
 
         ''' <summary>mudtSNAME(0) の会社・MAIN・SUB の名称と値を mudtSNAME(0) へ取得（無ければFalse）</summary>
         Public Function fncその他名_get() As Boolean
-            Dim strSql As String = "select NM, VALUE1, VALUE2 from SNAME where KAISYA = :KAISYA and MAIN = :MAIN and SUB = :SUB"
+            Dim strSql As String = "select VALUE1, VALUE2 from SNAME where KAISYA = :KAISYA and MAIN = :MAIN and SUB = :SUB"
             Try
                 With mudtSNAME(0)
                     Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", .mintKAISYA, "MAIN", .mintMAIN, "SUB", .mlngSUB).ExecuteReader
                     Dim blnRtn As Boolean = objRd.Read
                     If blnRtn Then
-                        .mstrNM = objRd("NM")
                         .mdecVALUE1 = clsCommDB.fncDec(objRd("VALUE1"))
                         .mdecVALUE2 = clsCommDB.fncDec(objRd("VALUE2"))
                     Else
-                        .mstrNM = ""
                         .mdecVALUE1 = 0
                         .mdecVALUE2 = 0
                     End If
@@ -47,13 +44,11 @@ Namespace clsSNAME
             End Try
         End Function
 
-        ''' <summary>MAIN の SUB lngSKEY～lngEKEY（lngSKEY > lngEKEY なら全て）を CD/NM 行で dtb に作り直す</summary>
+        ''' <summary>MAIN の全 SUB を CD/NM 行で dtb に作り直す（呼び出し元は常に lngSKEY > lngEKEY = 全て）</summary>
         Public Function fncMainDBTable(ByVal dtb As DataTable, ByVal intMain As Integer, ByVal lngSKEY As Long, ByVal lngEKEY As Long) As Boolean
-            Dim strSql As String = "select SUB, NM from SNAME where KAISYA = :KAISYA and MAIN = :MAIN"
-            If lngSKEY <= lngEKEY Then strSql &= " and SUB between :SKEY and :EKEY"
-            strSql &= " order by SUB"
+            Dim strSql As String = "select SUB, NM from SNAME where KAISYA = :KAISYA and MAIN = :MAIN order by SUB"
             Try
-                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mintKAISYA, "MAIN", intMain, "SKEY", lngSKEY, "EKEY", lngEKEY).ExecuteReader
+                Dim objRd As OracleDataReader = clsCommDB.fncCmd(mcnnMate, strSql, "KAISYA", mintKAISYA, "MAIN", intMain).ExecuteReader
                 dtb.Rows.Clear()
                 Do While objRd.Read
                     dtb.Rows.Add(objRd("SUB"), objRd("NM"))

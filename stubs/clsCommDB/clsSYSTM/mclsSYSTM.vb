@@ -4,7 +4,6 @@ Namespace clsSYSTM
     Public Class mclsSYSTM
         Public Structure Data
             Public mintKAISYA As Integer
-            Public mstrNM As String
             Public mintHASU As Integer          '端数処理 0 切捨 / 1 四捨五入 / 2 切上
             Public mintHADENGYO As Integer      '発注伝票の最大行数
         End Structure
@@ -20,12 +19,11 @@ Namespace clsSYSTM
 
         ''' <summary>mudtSYSTM(0) の会社のシステムマスターを mudtSYSTM(0) へ取得（無ければFalse）</summary>
         Public Function fncシステム_get() As Boolean
-            Dim strSql As String = "select NM, HASU, HADENGYO from SYSTM where KAISYA = :KAISYA"
+            Dim strSql As String = "select HASU, HADENGYO from SYSTM where KAISYA = :KAISYA"
             Return clsCommDB.fncRowGet(mcnnMate, mobjcommDB, strSql,
                 Function() New Object() {"KAISYA", mudtSYSTM(0).mintKAISYA},
                 Sub(objRd)
                     With mudtSYSTM(0)
-                        .mstrNM = objRd("NM")
                         .mintHASU = objRd("HASU")
                         .mintHADENGYO = objRd("HADENGYO")
                     End With

@@ -78,8 +78,7 @@ Namespace frmMASTER_GET
             Me.ActiveControl = lsvList
         End Sub
 
-        ' Conditions with the flag on are read from the boxes; one with the flag off still limits
-        ' the codes when the caller gave it a range (the name master by code range).
+        ' Conditions with the flag on are read from the boxes and limit the codes.
         Private Sub subList()
             Dim strTable As String
             Dim strCD As String = "CD"
@@ -111,8 +110,6 @@ Namespace frmMASTER_GET
                 If blnFlag(i) Then
                     lngFrom(i) = CLng(Val(txtFrom(i).Text))
                     lngTo(i) = CLng(Val(txtTo(i).Text))
-                End If
-                If blnFlag(i) OrElse lngFrom(i) <> 0 OrElse lngTo(i) <> 0 Then
                     strSql &= " and " & strCD & " between :F" & i & " and :T" & i
                     objCmd.Parameters.AddWithValue(":F" & i, lngFrom(i))
                     objCmd.Parameters.AddWithValue(":T" & i, lngTo(i))
