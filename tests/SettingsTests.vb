@@ -111,12 +111,11 @@ Public Class SettingsTests
                          Assert.Equal("50", frm.txt掛率.Text)
                          Assert.Same(frm.txtBland, frm.ActiveControl)
                          Assert.Equal(udtExpected(7).strMemo1, frm.CntFP.mcntFPstrMsg)
-                         frm = fncStart()
+                         frm = fncStartAnswering()
                          Assert.Equal(udtExpected, gudt項目Data)
                          Assert.False(frm.chkItaku.Visible)
                          Assert.Equal({"50", "TEST"}, {frm.txt掛率.Text, frm.txtBiko.Text})
                          ' the settings open again over the text default
-                         gsubDialog = AddressOf subAnswer
                          Dim strRow7 As String = ""
                          subSettings(frm, "9999", Sub(dlg)
                                                       strRow7 = fncRow(dlg, 7)

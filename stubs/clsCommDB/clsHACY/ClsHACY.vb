@@ -173,7 +173,7 @@ Namespace clsHACY
         End Function
 
         Public Function FncHACYU_Insert_Syori() As Boolean
-            Return fncWrite(False, True)
+            Return fncWrite(True, False)
         End Function
 
         ''' <summary>mudtM(1…mintM_udt_Max) で伝票を更新: GYO > 0 は保存済みレコードを更新（削除行は削除）、GYO = 0 は最大 GYO の次で追加</summary>
@@ -182,21 +182,19 @@ Namespace clsHACY
         End Function
 
         Public Function FncHACYU_Delete_Syori() As Boolean
-            Return fncWrite(True, False)
+            Return fncWrite(False, False)
         End Function
 
-        ''' <summary>１トランザクションで 伝票の削除（blnDelete のみ）、mudtM の登録（blnInsert のみ、削除行は除く）か更新（両方）、新規JANの商品登録</summary>
-        Private Function fncWrite(ByVal blnDelete As Boolean, ByVal blnInsert As Boolean) As Boolean
+        ''' <summary>１トランザクションで mudtM の書込（blnWrite: 登録、blnUpdate なら GYO による更新）か伝票の削除、新規JANの商品登録</summary>
+        Private Function fncWrite(ByVal blnWrite As Boolean, ByVal blnUpdate As Boolean) As Boolean
             Dim strSql As String = ""
             Dim trn As OracleTransaction = Nothing
-            Dim blnUpdate As Boolean = blnDelete AndAlso blnInsert
             Try
                 trn = mcnnMate.BeginTransaction
-                If blnDelete AndAlso Not blnUpdate Then
+                If Not blnWrite Then
                     strSql = "delete from HACY" & C_KEY
                     fncCmd(strSql, trn).ExecuteNonQuery()
-                End If
-                If blnInsert Then
+                Else
                     Dim strCols As String = String.Join(", ", mdicCol.Keys)
                     Dim strSql追加 As String = "insert into HACY (KAISYA, S_DATE, TENPO, KUBN, SIIRE, DENP, " & strCols &
                         ", PGMID, INDATE, INTIME, INTANTO, INTNMTNO) values (:KAISYA, :S_DATE, :TENPO, :KUBN, :SIIRE, :DENP, :" &
