@@ -577,10 +577,11 @@ Partial Public Class frmYA0209
             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
 
             Me.cboTenpo.Enabled = False
+        Else
+            ' With no fixed processing store, the store box shows gintIni店舗.
+            Me.txtTenpo.Text = gintIni店舗.ToString
+            Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
         End If
-        ' Whichever branch ran, the store box then shows gintIni店舗.
-        Me.txtTenpo.Text = gintIni店舗.ToString
-        Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
 
         Me.cboKUBUN.Focus()
         mblnChk_Cancel = False
@@ -688,9 +689,10 @@ Partial Public Class frmYA0209
             End If
 
             ' ReDim without Preserve discards all line data. It leaves 6 elements and 11 by 6
-            ' sub-elements.
+            ' sub-elements, and the lines of the next slip are numbered from 1 again.
             ReDim gudtMeisai(5)
             ReDim gudtMeisaiSub(10, 5)
+            gintLastMGYO = 0
 
         End If
         mstrNextFocus = ""

@@ -46,8 +46,8 @@ Partial Public Class frmYA0209
 
                     Case 5
 
-                        ' 99999 means no processing store is set, so the code and name are
-                        ' blanked.
+                        ' 99999 means no processing store is fixed: the code and name are
+                        ' cleared and then show the terminal's store.
                         If gintIni処理店舗 <> 99999 Then
 
                             mctrlKey(intCnt).Text = gintIni処理店舗.ToString
@@ -58,10 +58,10 @@ Partial Public Class frmYA0209
                             mctrlKey(intCnt).Text = ""
                             Me.lblTenpoNM.Text = ""
 
-                        End If
+                            mctrlKey(intCnt).Text = gintIni店舗.ToString
+                            Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
 
-                        mctrlKey(intCnt).Text = gintIni店舗.ToString
-                        Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
+                        End If
 
 
                     Case 6
@@ -160,6 +160,9 @@ Partial Public Class frmYA0209
                         Case 9
                             strMsg = "担当者の入力がありません"
 
+                        Case 10
+                            strMsg = "掛率の入力がありません"
+
                         Case 11
                             strMsg = "処理日の入力がありません"
 
@@ -247,9 +250,9 @@ Partial Public Class frmYA0209
                     Case 7
                         strMsg = "ブランドの入力がありません"
 
-                    ' Staff is optional when searching. Continue For moves on to the next field
-                    ' without setting a message.
-                    Case 9
+                    ' Staff and rate are optional when searching. Continue For moves on to the
+                    ' next field without setting a message.
+                    Case 9, 10
                         Continue For
 
                     Case 11

@@ -407,7 +407,7 @@ Partial Public Class frmYA0209
                 End If
 
                 If fncGetNM_MyTable(gdtb季節, mrsMEISAI.ActiveCell.Value) = "未登録" Then
-                    Return 0
+                    Return -1
                 End If
                 gudtMeisai(intGyou + 1).intKISETU = intRET
             Case "TAG"   'タグ/ラベルコード
@@ -693,11 +693,9 @@ Partial Public Class frmYA0209
             Case 0, 1
                 If gudtMeisai(intMRow).decUKIN <> decUKINN Then
                     gudtMeisai(intMRow).decUKIN = decUKINN
-                    ' The tax-inclusive price is filled in only while it is still 0, so a value
-                    ' entered earlier is kept.
-                    If gudtMeisai(intMRow).decUKINS = 0 Then
-                        gudtMeisai(intMRow).decUKINS = fncGet税込額(gudtMeisai(intMRow).decUKIN, gint端数処理, gudtMeisai(intMRow).intBUMON)
-                    End If
+                    ' The tax-inclusive price is derived again from the new price, so the pair
+                    ' stays consistent.
+                    gudtMeisai(intMRow).decUKINS = fncGet税込額(gudtMeisai(intMRow).decUKIN, gint端数処理, gudtMeisai(intMRow).intBUMON)
                 End If
                 If gudtMeisai(intMRow).intTAXKUBN = 0 Then
                     gudtMeisai(intMRow).decDKIN = gudtMeisai(intMRow).decUKIN * decrate

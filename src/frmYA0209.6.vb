@@ -19,11 +19,9 @@ Partial Public Class frmYA0209
             Case 0, 1
                 If gudtMeisai(intMRow + 1).decUKINS <> decUKINN Then
                     gudtMeisai(intMRow + 1).decUKINS = decUKINN
-                    ' The tax-exclusive amount is derived only while it is still zero, so a value
-                    ' already set is kept.
-                    If gudtMeisai(intMRow + 1).decUKIN = 0 Then
-                        gudtMeisai(intMRow + 1).decUKIN = fncGet税抜額(gudtMeisai(intMRow + 1).decUKINS, gint端数処理, gudtMeisai(intMRow + 1).intBUMON)
-                    End If
+                    ' The tax-exclusive amount is derived again from the new price, so the pair
+                    ' stays consistent.
+                    gudtMeisai(intMRow + 1).decUKIN = fncGet税抜額(gudtMeisai(intMRow + 1).decUKINS, gint端数処理, gudtMeisai(intMRow + 1).intBUMON)
                 End If
                 ' For tax-inclusive lines DKINS is recomputed from the rate even when UKINS did
                 ' not change.
@@ -388,7 +386,7 @@ Partial Public Class frmYA0209
                                 .intGENKA = CInt(gudtMeisai(i).decDKIN)
                                 .intPRES = 0 ''更新なし
 
-                                .intMGYO = i
+                                .intMGYO = gudtMeisai(i).intMGYO
                                 .intLABELNO = gudtMeisai(i).intLABELNO
                                 strWide = gudtMeisai(i).strCOLONAME
                                 .strCOLONAME = fncTrimByteSize(strWide, WideLen)

@@ -221,7 +221,9 @@ Module modMyTool
 
         ' Disabled controls are left untouched. The sender must be a Control.
         If Cal.Enabled Then
-            ' Shows the default form instance, which is reused between calls.
+            ' Shows the default form instance, which is reused between calls, so the result flag
+            ' of an earlier pick is cleared first.
+            mFrmMCalender.mblnOutFlag = False
             mFrmMCalender.ShowDialog()
             If mFrmMCalender.mblnOutFlag Then
                 Cal.Text = Format(mFrmMCalender.mdtmOutDate, "yyyy/MM/dd")

@@ -612,6 +612,7 @@ Module modYA0209
             If objRd.Read Then
                 lngRtn = objRd(0)
             End If
+            objRd.Close()
 
         Catch ex As Exception
 

@@ -175,7 +175,7 @@ Friend Module FormDriver
 
     ''' <summary>
     ''' Runs act with one element of the common settings file changed, then restores the file. An
-    ''' open main window is closed first, since closing writes the settings back.
+    ''' open main window is closed first and last, since closing writes the settings back.
     ''' </summary>
     Friend Sub subWithSetting(ByVal strName As String, ByVal strValue As String, ByVal act As Action)
         subClose()
@@ -185,6 +185,7 @@ Friend Module FormDriver
         Try
             act()
         Finally
+            subClose()
             File.WriteAllText(gstrSettingsFile, strOld)
         End Try
     End Sub

@@ -161,6 +161,9 @@ Public Class LookupTests
                      subRaise(frm.lblDDate, "OnClick")
                      Assert.Equal("2025/03/20", frm.txtNDate.Text)
                      Assert.Same(frm.txtDenp, frm.ActiveControl)
+                     ' closed with the window's close box (no pick), then Esc
+                     gsubDialog = Sub(dlg) dlg.Close()
+                     subRaise(frm.txtSDate, "OnDoubleClick")
                      gsubDialog = Sub(dlg) subKeyDown(dlg, Keys.Escape)
                      subRaise(frm.txtSDate, "OnDoubleClick")
                      Assert.Equal(Format(Today.AddDays(-1), "yyyy/MM/dd"), frm.txtSDate.Text)

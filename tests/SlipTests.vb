@@ -95,8 +95,8 @@ Public Class SlipTests
         subRunUI(Sub()
                      Dim frm As frmYA0209 = fncStart()
                      Dim intDenp As Integer = fncRegister(frm)
-                     ' what a change must keep of the stored records
-                     subExecSql("UPDATE HACY SET HAKUBN = 7, HAHOU = 8, MEMO2 = 'm', INDATE = 20200101 WHERE DENP = :P0", intDenp)
+                     ' what a change must keep of the stored records, line numbers (MGYO) included
+                     subExecSql("UPDATE HACY SET HAKUBN = 7, HAHOU = 8, MEMO2 = 'm', INDATE = 20200101, MGYO = MGYO * 3 WHERE DENP = :P0", intDenp)
                      subLoad(frm, 7, intDenp)
                      Assert.Empty(glstMessages)
                      Assert.False(frm.txtDenp.Enabled)
@@ -125,8 +125,9 @@ Public Class SlipTests
                      Assert.Empty(glstMessages)
                      Assert.Equal("伝票番号 :    " & intDenp & " を変更登録しました。", frm.CntFP.mcntFPstrMsg)
                      ' the ticked line's record (GYO 3) is gone; the new line (supplier 1: order type 1, method 1) gets GYO 4
-                     Assert.Equal({"1/BS-1001/1/5/1/7/8/m/20200101", "2/BS-1001/2/3/1/7/8/m/20200101", "4/BS-3001/1/1/2/1/1/ /" & Format(Today, "yyyyMMdd")},
-                                  fncRows("GYO||'/'||HINBAN||'/'||MPOS||'/'||KOSU||'/'||JAN_FLAG||'/'||HAKUBN||'/'||HAHOU||'/'||MEMO2||'/'||INDATE", intDenp))
+                     ' and the line number after the highest stored one
+                     Assert.Equal({"1/3/BS-1001/1/5/1/7/8/m/20200101", "2/3/BS-1001/2/3/1/7/8/m/20200101", "4/7/BS-3001/1/1/2/1/1/ /" & Format(Today, "yyyyMMdd")},
+                                  fncRows("GYO||'/'||MGYO||'/'||HINBAN||'/'||MPOS||'/'||KOSU||'/'||JAN_FLAG||'/'||HAKUBN||'/'||HAHOU||'/'||MEMO2||'/'||INDATE", intDenp))
                  End Sub)
     End Sub
 
@@ -157,6 +158,7 @@ Public Class SlipTests
                                                    New Object() {frm.txtBland, "", "ブランドの入力がありません"},
                                                    New Object() {frm.txtSDate, "", "処理日の入力がありません"},
                                                    New Object() {frm.txtNDate, "", "納品日付の入力がありません"},
+                                                   New Object() {frm.txt掛率, "", "掛率の入力がありません"},
                                                    New Object() {frm.txtSiire, "9", "仕入先の登録がありません"},
                                                    New Object() {frm.txtDenp, "77", "既にこの伝票はあります。 処理を中止します。"}}
                          Dim strOld As String = t(0).Text
@@ -169,6 +171,11 @@ Public Class SlipTests
                      Next
                      subLoad(frm, 7, 78)
                      Assert.Equal("この発注伝票はありません。" & vbCrLf & "    処理を中止します", glstMessages.Last())
+                     ' the rate is no slip key: with rate 0 a missing slip number is still reported
+                     frm.txt掛率.Text = "0"
+                     frm.txtDenp.Text = ""
+                     subKeyDown(frm.txtDenp, Keys.Enter)
+                     Assert.Equal("伝票番号の入力がありません", glstMessages.Last())
                      Assert.True(frm.txtDenp.Enabled)
                  End Sub)
     End Sub

@@ -43,6 +43,14 @@ Public Class StartTests
                      Assert.Equal("", frm.txtBiko.Text)
                      Assert.Equal("1", frm.txtTenpo.Text)
                      Assert.Equal(Format(Today, "yyyy/MM/dd"), frm.txtSDate.Text)
+                     ' a fixed processing store is shown locked, at start and after F3
+                     subWithSetting("Xml処理店舗", "2", Sub()
+                                                         frm = fncStart()
+                                                         Assert.Equal({"2", "駅前店", "False"}, {frm.txtTenpo.Text, frm.lblTenpoNM.Text, frm.txtTenpo.Enabled.ToString})
+                                                         frm.CntFP.cntFkey_Down_Chk(3)
+                                                         subPump()
+                                                         Assert.Equal({"2", "駅前店"}, {frm.txtTenpo.Text, frm.lblTenpoNM.Text})
+                                                     End Sub)
                  End Sub)
     End Sub
 
