@@ -10,13 +10,13 @@ Public Class frmYA0209_設定
     Private Const F中止 As Int32 = 3
     Private Const F実行 As Int32 = 12
 
-    Dim Fkey(24) As Boolean
+    Dim Fkey(C_MAX_Fkey) As Boolean
 
     '変数定義
-    Private mrbn(13) As RadioButton
-    Private mcboUse(13) As ComboBox
-    Private mcboInit(13) As ComboBox
-    Private mtxtValue(13) As TextBox
+    Private mrbn(C_MAX_項目) As RadioButton
+    Private mcboUse(C_MAX_項目) As ComboBox
+    Private mcboInit(C_MAX_項目) As ComboBox
+    Private mtxtValue(C_MAX_項目) As TextBox
 
     '-----------------
     '--- フォームロード 
@@ -134,7 +134,7 @@ Public Class frmYA0209_設定
 
         Dim intBufCnt As Integer
         ' Fkey has 25 slots and slot 0 is not copied.
-        For intBufCnt = 1 To 24
+        For intBufCnt = 1 To C_MAX_Fkey
             Fkey(intBufCnt) = CntFP.mcntFPintF_FUNC(intBufCnt)
         Next
 
@@ -144,7 +144,7 @@ Public Class frmYA0209_設定
 
     End Sub
 
-    Private Sub FrmMT1205_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmYA0209_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
             ' Keys.F1 is 112, so subtracting 111 turns F1..F12 into 1..12, the numbers F終了, F中止
             ' and F実行 use.
@@ -152,7 +152,7 @@ Public Class frmYA0209_設定
         End If
     End Sub
 
-    Private Sub frmYA0209_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
+    Private Sub frmYA0209_設定_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
 
     End Sub
 
@@ -199,17 +199,17 @@ Public Class frmYA0209_設定
 
         Dim intCounter As Integer
 
-        For intCounter = 2 To 13
+        For intCounter = KeyCtrl.区分 To C_MAX_項目
 
             Call subSetComboBox(mcboUse(intCounter), gudt項目Data(intCounter).intLevel)
             Call subSetComboBox(mcboInit(intCounter), gudt項目Data(intCounter).intInit)
 
             Dim iBuf As Integer
-            If intCounter <= 4 Then iBuf = fncCheck_CInt(gudt項目Data(intCounter).strNewSet.Trim())
+            If intCounter <= KeyCtrl.伝票印刷 Then iBuf = fncCheck_CInt(gudt項目Data(intCounter).strNewSet.Trim())
 
             Select Case intCounter
 
-                Case 2
+                Case KeyCtrl.区分
                     ' txtValue1 accepts 0 to 4, so a stored value above 4 is shown as 0.
                     If iBuf > 4 Then
                         mtxtValue(intCounter).Text = "0"
@@ -219,14 +219,14 @@ Public Class frmYA0209_設定
 
                 ' These two slots show the ini values, not strNewSet. On save their text is still
                 ' written to strNewSet, and this method leaves the ini values unchanged.
-                Case 5
+                Case KeyCtrl.店舗
                     mtxtValue(intCounter).Text = gintIni店舗.ToString
 
-                Case 9
+                Case KeyCtrl.担当者
                     mtxtValue(intCounter).Text = glngIni担当者.ToString
 
                 ' Any nonzero stored value shows as 1, since these boxes accept only 0 or 1.
-                Case 3, 4
+                Case KeyCtrl.委託仕入, KeyCtrl.伝票印刷
                     If iBuf = 0 Then
                         mtxtValue(intCounter).Text = "0"
                     Else
@@ -234,7 +234,7 @@ Public Class frmYA0209_設定
                     End If
 
                 Case Else
-                    mtxtValue(intCounter).Text = CType(gudt項目Data(intCounter).strNewSet, String)
+                    mtxtValue(intCounter).Text = gudt項目Data(intCounter).strNewSet
 
             End Select
 
@@ -254,25 +254,21 @@ Public Class frmYA0209_設定
 
         Dim intCounter As Integer
         Dim strMSG As String
-        Dim intI As Integer
 
-        strMSG = ""
         strMSG = "この設定に更新してもよろしいですか？　"
 
         If Windows.Forms.DialogResult.Yes <> MessageBox.Show(strMSG, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) Then
             Return False
         End If
 
-        For intCounter = 2 To 13
-
-            intI = intCounter
+        For intCounter = KeyCtrl.区分 To C_MAX_項目
 
             ' Index 0 becomes 1 and index 1 becomes 0, matching subSetComboBox.
-            gudt項目Data(intI).intLevel = mcboUse(intCounter).SelectedIndex Xor 1
-            gudt項目Data(intI).intInit = mcboInit(intCounter).SelectedIndex Xor 1
+            gudt項目Data(intCounter).intLevel = mcboUse(intCounter).SelectedIndex Xor 1
+            gudt項目Data(intCounter).intInit = mcboInit(intCounter).SelectedIndex Xor 1
             ' Only the checked button stores 1, so at most one slot keeps focus after saving.
-            gudt項目Data(intI).intFocus = CInt(IIf(mrbn(intCounter).Checked = True, 1, 0))
-            gudt項目Data(intI).strNewSet = CType(mtxtValue(intCounter).Text, String)
+            gudt項目Data(intCounter).intFocus = CInt(IIf(mrbn(intCounter).Checked = True, 1, 0))
+            gudt項目Data(intCounter).strNewSet = mtxtValue(intCounter).Text
 
         Next intCounter
 
