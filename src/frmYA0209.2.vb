@@ -406,7 +406,6 @@ Partial Public Class frmYA0209
                 Me.BackColor = gcolB新規
                 pnlKey.BackColor = gcolB新規
                 pnlTAIL.BackColor = gcolB新規
-                Me.lbl処理区分.Text = gstr新規処理
                 Me.lbl処理区分.ForeColor = gcolF新規
                 Me.lbl処理区分.Text = gstr新規処理
                 mrsMEISAI.EditType = EditType.Overwrite
@@ -414,7 +413,6 @@ Partial Public Class frmYA0209
                 Me.BackColor = gcolB変更
                 pnlKey.BackColor = gcolB変更
                 pnlTAIL.BackColor = gcolB変更
-                Me.lbl処理区分.Text = gstr新規処理
                 Me.lbl処理区分.ForeColor = gcolF変更
                 Me.lbl処理区分.Text = gstr変更処理
                 mrsMEISAI.EditType = EditType.Overwrite
@@ -422,7 +420,6 @@ Partial Public Class frmYA0209
                 Me.BackColor = gcolB削除
                 pnlKey.BackColor = gcolB削除
                 pnlTAIL.BackColor = gcolB削除
-                Me.lbl処理区分.Text = gstr新規処理
                 Me.lbl処理区分.ForeColor = gcolF削除
                 Me.lbl処理区分.Text = gstr削除処理
                 ' In delete mode the lines are read-only, so a loaded slip can be deleted but not
@@ -496,23 +493,23 @@ Partial Public Class frmYA0209
         End If
 
         'アサインドロー情報 2015/9/25 ADD ---START---
-        Dim adrtxi As GrapeCity.Win.ElTabelle.Template
-        adrtxi = Me.mrsMEISAI.Template
+        Dim objTemplate As GrapeCity.Win.ElTabelle.Template
+        objTemplate = Me.mrsMEISAI.Template
         ' Column 17 is hidden by drawing its text in its background colour and blocking
         ' activation. It is not removed, so column positions in the template stay the same.
         If gblnTagEnable = False Then
 
-            adrtxi.ColumnHeaders(17, 1).ForeColor = adrtxi.ColumnHeaders(17, 1).BackColor
-            adrtxi.Cells(17, 1).ForeColor = adrtxi.Cells(17, 1).BackColor
-            adrtxi.Cells(17, 1).CanActivate = gblnTagEnable
+            objTemplate.ColumnHeaders(17, 1).ForeColor = objTemplate.ColumnHeaders(17, 1).BackColor
+            objTemplate.Cells(17, 1).ForeColor = objTemplate.Cells(17, 1).BackColor
+            objTemplate.Cells(17, 1).CanActivate = gblnTagEnable
         End If
 
         If gblnNameEnable = False Then
 
-            adrtxi.Cells(1, 1).CanActivate = gblnNameEnable
+            objTemplate.Cells(1, 1).CanActivate = gblnNameEnable
         End If
         ' The edited template is assigned back to the grid.
-        Me.mrsMEISAI.Template = adrtxi
+        Me.mrsMEISAI.Template = objTemplate
         'アサインドロー情報 2015/9/25 ADD --- END ----
 
         ''部門索引Get

@@ -656,13 +656,9 @@ Partial Public Class frmYA0209
 	
 	
 	Private Function fncGetSiireInfo(ByVal intSiire As Integer) As Boolean
-		Dim strMsg As String
-		Dim strBODY As String
 		Dim blnSiire As Boolean
 		
 		blnSiire = False
-		strMsg = ""
-		strBODY = ""
 		
 		'20070121
 		ReDim gobjSiire.mudtSIIRE(0)

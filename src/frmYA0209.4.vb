@@ -46,17 +46,14 @@ Partial Public Class frmYA0209
 
                     Case 5
 
-                        ' 99999 means no processing store is fixed: the code and name are
-                        ' cleared and then show the terminal's store.
+                        ' 99999 means no processing store is fixed: the code and name show the
+                        ' terminal's store.
                         If gintIni処理店舗 <> 99999 Then
 
                             mctrlKey(intCnt).Text = gintIni処理店舗.ToString
                             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
 
                         Else
-
-                            mctrlKey(intCnt).Text = ""
-                            Me.lblTenpoNM.Text = ""
 
                             mctrlKey(intCnt).Text = gintIni店舗.ToString
                             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni店舗)
@@ -645,7 +642,7 @@ Partial Public Class frmYA0209
     End Sub
 
 
-    Private Sub mrsSITZM_EnterEdit(ByVal sender As Object, _
+    Private Sub mrsMEISAI_EnterEdit(ByVal sender As Object, _
               ByVal e As GrapeCity.Win.ElTabelle.MEnterEditEventArgs) Handles mrsMEISAI.EnterEdit
 
         mblnFlgMrsNG = False

@@ -72,7 +72,7 @@ Partial Public Class frmYA0209
                             mrsMEISAI.ActiveCell.Text = .mlngOutCD.ToString
 
                             mrsMEISAI.Focus()
-                            intRet = fncGetFirstSize(CInt(.mlngOutCD.ToString))
+                            intRet = fncGetFirstSize(CInt(.mlngOutCD))
 
                             If 0 < intRet Then
                                 Dim intRow As Integer
@@ -590,11 +590,8 @@ Partial Public Class frmYA0209
 
     Private Function fncCell_SIZE(ByVal intMRow As Integer, ByVal intSIZEPAT As Integer) As Integer
         Dim drwSIZE As DataRow
-        Dim dtb As DataTable
         Dim i As Integer
         Dim intCol As Integer
-        Dim col As Integer
-        Dim intRow As Integer
         Dim objItem(0) As Object
 
         intMRow += 1
@@ -607,32 +604,29 @@ Partial Public Class frmYA0209
         mstrNextFocus = ""
         ' The size table key is the pattern number plus 700, e.g. pattern 12 is looked up as 712.
         ' Rows.Find needs a primary key on gdtbSIZE.
-        objItem(0) = intSIZEPAT + 700
-        dtb = gdtbSIZE
-        drwSIZE = dtb.Rows.Find(objItem)
+        objItem(0) = intSIZEPAT + C_OFSET_PATERN
+        drwSIZE = gdtbSIZE.Rows.Find(objItem)
 
         If Not drwSIZE Is Nothing Then
             '存在すればソースデータ設定
-            For i = 1 To 10
-                intCol = i
-                ' gudtMeisaiSub is indexed (size, data row), so intCol holds the size and col
-                ' holds the data row.
-                col = intMRow
-                intRow = i + 3
+            For i = 1 To C_MAX_SUB
+                ' gudtMeisaiSub is indexed (size, data row); the size's quantity is sheet column
+                ' size + 3.
+                intCol = i + 3
 
-                gudtMeisaiSub(intCol, col).intSIZENO = CInt(drwSIZE("VALUE1_" & i.ToString))
-                gudtMeisaiSub(intCol, col).strSIZE_NM = drwSIZE("NM_" & i.ToString).ToString
-                If "" <> Trim(gudtMeisaiSub(intCol, col).strSIZE_NM) Then      '空ではないとき入力OK
-                    mrsMEISAI(intMRow - 1, intRow, 1).CanActivate = True
+                gudtMeisaiSub(i, intMRow).intSIZENO = CInt(drwSIZE("VALUE1_" & i.ToString))
+                gudtMeisaiSub(i, intMRow).strSIZE_NM = drwSIZE("NM_" & i.ToString).ToString
+                If "" <> Trim(gudtMeisaiSub(i, intMRow).strSIZE_NM) Then      '空ではないとき入力OK
+                    mrsMEISAI(intMRow - 1, intCol, 1).CanActivate = True
                     If mstrNextFocus = "" Then
                         mstrNextFocus = "SIZE" & i.ToString("00") & "_KOSU"
                     End If
                 Else
-                    gudtMeisaiSub(intCol, col).decKOSU = 0
-                    mrsMEISAI(intMRow - 1, intRow, 1).Value = 0
-                    mrsMEISAI(intMRow - 1, intRow, 1).CanActivate = False
+                    gudtMeisaiSub(i, intMRow).decKOSU = 0
+                    mrsMEISAI(intMRow - 1, intCol, 1).Value = 0
+                    mrsMEISAI(intMRow - 1, intCol, 1).CanActivate = False
                 End If
-                mrsMEISAI(intMRow - 1, intRow, 0).Value = gudtMeisaiSub(intCol, col).strSIZE_NM
+                mrsMEISAI(intMRow - 1, intCol, 0).Value = gudtMeisaiSub(i, intMRow).strSIZE_NM
             Next
             ' Focus goes to the first size that has a name, or to UKIN if the pattern has none.
             If "" = mstrNextFocus Then

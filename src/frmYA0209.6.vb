@@ -364,7 +364,7 @@ Partial Public Class frmYA0209
                                 If intMeisaiMax = 1 Then
                                     .strMEMO1 = Me.txtBiko.Text
                                 End If
-                                .intSENDDATE = CInt(gudtMeisaiSub(k, i).intSIENDDATE)
+                                .intSENDDATE = gudtMeisaiSub(k, i).intSIENDDATE
 
                                 .intNDATE1 = gudtMeisai(i).intNDATE1
 
@@ -388,10 +388,8 @@ Partial Public Class frmYA0209
 
                                 .intMGYO = gudtMeisai(i).intMGYO
                                 .intLABELNO = gudtMeisai(i).intLABELNO
-                                strWide = gudtMeisai(i).strCOLONAME
-                                .strCOLONAME = fncTrimByteSize(strWide, WideLen)
-                                strWide = gudtMeisaiSub(k, i).strSIZE_NM
-                                .strSIZENAME = fncTrimByteSize(strWide, WideLen)
+                                .strCOLONAME = fncTrimByteSize(gudtMeisai(i).strCOLONAME, WideLen)
+                                .strSIZENAME = fncTrimByteSize(gudtMeisaiSub(k, i).strSIZE_NM, WideLen)
                                 .intMPOS = k
                                 ' Restores the offset removed when loading.
                                 .intSIZEPAT = gudtMeisai(i).intSIZEPAT + 700
@@ -524,8 +522,8 @@ Partial Public Class frmYA0209
     ''' <summary>
     ''' Checks only earlier array lines (from 1) and returns the array index, or -1.
     ''' </summary>
-    Private Function fncCheckSameHINBAN2(ByVal strHINBAN As String, ByVal intCneckGyo As Integer) As Integer
-        For i As Integer = 1 To intCneckGyo - 1
+    Private Function fncCheckSameHINBAN2(ByVal strHINBAN As String, ByVal intCheckGyo As Integer) As Integer
+        For i As Integer = 1 To intCheckGyo - 1
             With gudtMeisai(i)
                 If strHINBAN = .strHINBAN Then
                     If .intchkDelete = 0 Then
@@ -542,10 +540,10 @@ Partial Public Class frmYA0209
     ''' Returns the JAN of the first earlier non-deleted record with the same product, colour name,
     ''' size name and four prices, or -1. The caller treats any value below 1 as no match.
     ''' </summary>
-    Private Function fncGetJanCheckSameDataHACY(ByVal intCneckIndex As Integer) As Long
+    Private Function fncGetJanCheckSameDataHACY(ByVal intCheckIndex As Integer) As Long
         Dim i As Integer
-        Dim udtCheck As clsHACY.ClsHACY.Data_M = gobjHACY.mudtM(intCneckIndex)
-        For i = 1 To intCneckIndex - 1
+        Dim udtCheck As clsHACY.ClsHACY.Data_M = gobjHACY.mudtM(intCheckIndex)
+        For i = 1 To intCheckIndex - 1
             With gobjHACY.mudtM(i)
                 '同じ品番、同じカラー、同じサイズがあればJAN再利用の対象
                 If .strHINBAN = udtCheck.strHINBAN Then

@@ -134,12 +134,12 @@ Partial Public Class frmYA0209
         keyVal(0) = intSIZEPAT + 700
         drTarget = gdtbSIZE.Rows.Find(keyVal)
 
-        Dim lngLOOP As Integer
+        Dim intLOOP As Integer
         If Not drTarget Is Nothing Then
 
-            For lngLOOP = 1 To 10
-                If CInt(drTarget("VALUE1_" & lngLOOP.ToString)) > 0 Then
-                    Return lngLOOP
+            For intLOOP = 1 To 10
+                If CInt(drTarget("VALUE1_" & intLOOP.ToString)) > 0 Then
+                    Return intLOOP
                 End If
             Next
 

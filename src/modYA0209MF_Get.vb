@@ -15,7 +15,6 @@ Module modYA0209MF_Get
     ''' </summary>
     ''' <param name="ctrl">表示先コンボボックス</param>
     Public Sub subMF_Index_Get_Tenpo(Optional ByRef ctrl As ComboBox = Nothing)
-        Dim mclsTENPO As clsTENPO.mclsTENPO = gobjTenpo               '店舗
         Dim dataview1 As DataView
         Dim rowview As DataRowView
         Dim colKey(0) As DataColumn
@@ -29,7 +28,7 @@ Module modYA0209MF_Get
             gdtbTENPO.PrimaryKey = colKey
             gdtbTENPO.Columns.Add("NM", gTypeString)
         End If
-        With mclsTENPO
+        With gobjTenpo
             ' The company code is set on the shared gobjTenpo object before every query, so it
             ' always follows the current value of gintIni会社.
             .mintKAISYA = gintIni会社
@@ -61,7 +60,6 @@ Module modYA0209MF_Get
     ''' </summary>
     ''' <param name="ctrl">表示先コンボボックス</param>
     Public Sub subMF_Index_Get_Siire(Optional ByRef ctrl As ComboBox = Nothing)
-        Dim mclsSIIRE As clsSIIRE.mclsSIIRE = gobjSiire               '仕入先
         Dim dataview1 As DataView
         Dim rowview As DataRowView
         Dim colKey(0) As DataColumn
@@ -72,7 +70,7 @@ Module modYA0209MF_Get
             gdtbSIIRE.PrimaryKey = colKey
             gdtbSIIRE.Columns.Add("NM", gTypeString)
         End If
-        With mclsSIIRE
+        With gobjSiire
             .mintKAISYA = gintIni会社
             .fncSQL_DataTable_Index_Get(gdtbSIIRE)
         End With
@@ -96,7 +94,6 @@ Module modYA0209MF_Get
     ''' </summary>
     ''' <param name="ctrl">表示先コンボボックス</param>
     Public Sub subMF_Index_Get_Tanto(Optional ByRef ctrl As ComboBox = Nothing)
-        Dim mclsTANTO As clsTANTO.mclsTANTO = gobjTanto             '担当者
         Dim dataview1 As DataView
         Dim rowview As DataRowView
         Dim colKey(0) As DataColumn
@@ -108,7 +105,7 @@ Module modYA0209MF_Get
             gdtbTANTO.PrimaryKey = colKey
             gdtbTANTO.Columns.Add("NM", gTypeString)
         End If
-        With mclsTANTO
+        With gobjTanto
             .mintKAISYA = gintIni会社
             .fncSQL_DataTable_Index_Get(gdtbTANTO)
         End With
@@ -132,7 +129,6 @@ Module modYA0209MF_Get
     ''' </summary>
     ''' <param name="ctrl">表示先コンボボックス</param>
     Public Sub subMF_Index_Get_Bumon(Optional ByRef ctrl As ComboBox = Nothing)
-        Dim mclsBUMON As clsBUMON.mclsBUMON = gobjBumon             '部門
         Dim dataview1 As DataView
         Dim rowview As DataRowView
         Dim colKey(0) As DataColumn
@@ -143,7 +139,7 @@ Module modYA0209MF_Get
             gdtbBUMON.PrimaryKey = colKey
             gdtbBUMON.Columns.Add("NM", gTypeString)
         End If
-        With mclsBUMON
+        With gobjBumon
             .mintKaisya = gintIni会社
             .fncSQL_DataTable_Index_Get(gdtbBUMON)
         End With
@@ -167,7 +163,6 @@ Module modYA0209MF_Get
     ''' </summary>
     ''' <param name="ctrl">表示先コンボボックス</param>
     Public Sub subMF_Index_Get_Maker(Optional ByRef ctrl As ComboBox = Nothing)
-        Dim mclsMAKER As clsMAKER.mclsMAKER = gobjMaker             'メーカー
         Dim colKey(0) As DataColumn
 
         If gdtbMAKER Is Nothing = True Then
@@ -176,7 +171,7 @@ Module modYA0209MF_Get
             gdtbMAKER.PrimaryKey = colKey
             gdtbMAKER.Columns.Add("NM", gTypeString)
         End If
-        With mclsMAKER
+        With gobjMaker
             .mintKaisya = gintIni会社
             .fncSQL_DataTable_Index_Get(gdtbMAKER)
         End With
@@ -194,7 +189,6 @@ Module modYA0209MF_Get
     Public Sub subMF_Index_Get_その他名(ByRef dtb As DataTable,
                                         ByVal intMainKey As Integer,
                                         Optional ByRef ctrl As ComboBox = Nothing)
-        Dim mclsSNAME As clsSNAME.mclsSNAME = gobjSName    '略号名称マスタークラス
         Dim colKey(0) As DataColumn
         Dim lngSKEY As Long = 1
         Dim lngEKEY As Long = 0
@@ -208,7 +202,7 @@ Module modYA0209MF_Get
             dtb.Columns.Add("NM", gTypeString)
         End If
 
-        With mclsSNAME
+        With gobjSName
             .mintKaisya = gintIni会社
             .fncMainDBTable(dtb, intMainKey, lngSKEY, lngEKEY)
         End With
