@@ -69,9 +69,9 @@ Partial Public Class frmYA0209
     ''' Indexes run from 0 to 24, and only 1 to 24 are used. The array index is the key number
     ''' passed by the panel, not the F-key label. For example, index 6 is F7 New.
     ''' </summary>
-    Private mblnFkeyUse(24) As Boolean                       'Fキーの有効無効保持
+    Private mblnFkeyUse(C_MAX_Fkey) As Boolean                       'Fキーの有効無効保持
 
-    Private mctrlKey(13) As Control
+    Private mctrlKey(C_MAX_項目) As Control
     Private mintNewDenp As Integer = 0
     Private mblnDoubleAction As Boolean = False
     Private mblnModeASP As Boolean = False
@@ -236,10 +236,10 @@ Partial Public Class frmYA0209
                 mblnAction実行 = False
             ' For F1, F3 and F5 master search, field exit checks are switched off, so these keys
             ' work even when the current field holds invalid input.
-            Case (1 = intI) Or (3 = intI) Or (13 = intI)
+            Case (F終了 = intI) Or (F中止 = intI) Or (F担当 = intI)
                 NnsExitCheckSh = False
                 mblnChk_Cancel = True
-                If 12 = intI Then
+                If F実行 = intI Then
                     mblnAction実行 = True
                 End If
         End Select
@@ -252,23 +252,23 @@ Partial Public Class frmYA0209
     ''' <remarks></remarks>
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
         Select Case e
-            Case 1      'F1:終了
+            Case F終了
                 Me.Close()
-            Case 3      'F3:クリア
+            Case F中止
                 Call sub画面初期化(False)
                 CntFP.mcntFPstrMsg = ""
                 CntFP.cntsubFP_Disp(5)
                 Call subSetFocus_KeyControl()
-            Case 5
-            Case 6      'F7:新規
+            Case Fフリー
+            Case F新規
                 Call subInit_KeyControl(True)
                 genmMode = 処理Mode.新規
                 Call sub処理区分画面設定(genmMode)
                 txtDenp.Text = ""
-                mblnFkeyUse(11) = False
+                mblnFkeyUse(F検索) = False
                 Call subFkey_Function()
                 Call subSetFocus_KeyControl()
-            Case 7      'F8:変更
+            Case F変更
                 Dim objPassWard As frmPassW = Nothing
                 ' The password dialog appears only when the setting is above 0. With 0, change
                 ' mode starts without asking.
@@ -284,11 +284,11 @@ Partial Public Class frmYA0209
                     Call sub処理区分画面設定(genmMode)
                     ' Slip search (F11) is enabled only in change and delete modes, where an
                     ' existing slip must be loaded.
-                    mblnFkeyUse(11) = True
+                    mblnFkeyUse(F検索) = True
                     Call subFkey_Function()
                     Call subSetFocus_KeyControl()
                 End If
-            Case 8      'F9:削除
+            Case F削除
                 Dim objPassWard As frmPassW = Nothing
                 If 0 < gintIni伝票変更Pass Then
                     objPassWard = New frmPassW()
@@ -298,11 +298,11 @@ Partial Public Class frmYA0209
                 If 0 = gintIni伝票変更Pass OrElse objPassWard.DialogResult = Windows.Forms.DialogResult.Yes Then
                     genmMode = 処理Mode.削除
                     Call sub処理区分画面設定(genmMode)
-                    mblnFkeyUse(11) = True
+                    mblnFkeyUse(F検索) = True
                     Call subFkey_Function()
                     Call subSetFocus_KeyControl()
                 End If
-            Case 11     'F11:伝票検索
+            Case F検索
                 If genmMode = 処理Mode.変更 Or genmMode = 処理Mode.削除 Then
                     If fnc検索_FrmDENP_GET() = True Then
                         If fncGet_1伝票() Then
@@ -310,7 +310,7 @@ Partial Public Class frmYA0209
                         End If
                     End If
                 End If
-            Case 12     'F12:実行
+            Case F実行
                 ' Execution returns at once while mblnDoubleAction is set. The flag is cleared
                 ' after every run, whether or not it succeeded.
                 If mblnDoubleAction Then Exit Sub
@@ -333,11 +333,11 @@ Partial Public Class frmYA0209
                 End If
                 mblnDoubleAction = False
                 mblnAction実行 = False
-            Case 13     'F5:マスタ検索
+            Case F担当
                 mblnChk_Cancel = False
                 Call fnc検索ByMasterGet(-14, Nothing)
                 CntFP.cntsubFP_Disp(1)
-            Case 17
+            Case F設定
                 ' The settings form changes the item data. The file is written only when it
                 ' returns Yes.
                 Dim frm設定 = New frmYA0209_設定                 'Ver1.41.3⑧ ADD
@@ -377,18 +377,18 @@ Partial Public Class frmYA0209
         With mXml画面定義
             ' Each index from 2 to 13 of gudt項目Data goes to its own XML element. Changing an index
             ' changes which screen field that element stores.
-            .Xml区分 = fncMake1Line(gudt項目Data(2))
-            .Xml委託仕入 = fncMake1Line(gudt項目Data(3))
-            .Xml伝票印刷 = fncMake1Line(gudt項目Data(4))
-            .Xml店舗 = fncMake1Line(gudt項目Data(5))
-            .Xml仕入先 = fncMake1Line(gudt項目Data(6))
-            .Xmlブランド = fncMake1Line(gudt項目Data(7))
-            .Xml備考 = fncMake1Line(gudt項目Data(8))
-            .Xml担当者 = fncMake1Line(gudt項目Data(9))
-            .Xml掛率 = fncMake1Line(gudt項目Data(10))
-            .Xml処理日付 = fncMake1Line(gudt項目Data(11))
-            .Xml納品日付 = fncMake1Line(gudt項目Data(12))
-            .Xml伝票番号 = fncMake1Line(gudt項目Data(13))
+            .Xml区分 = fncMake1Line(gudt項目Data(KeyCtrl.区分))
+            .Xml委託仕入 = fncMake1Line(gudt項目Data(KeyCtrl.委託仕入))
+            .Xml伝票印刷 = fncMake1Line(gudt項目Data(KeyCtrl.伝票印刷))
+            .Xml店舗 = fncMake1Line(gudt項目Data(KeyCtrl.店舗))
+            .Xml仕入先 = fncMake1Line(gudt項目Data(KeyCtrl.仕入先))
+            .Xmlブランド = fncMake1Line(gudt項目Data(KeyCtrl.ブランド))
+            .Xml備考 = fncMake1Line(gudt項目Data(KeyCtrl.備考))
+            .Xml担当者 = fncMake1Line(gudt項目Data(KeyCtrl.担当者))
+            .Xml掛率 = fncMake1Line(gudt項目Data(KeyCtrl.掛率))
+            .Xml処理日付 = fncMake1Line(gudt項目Data(KeyCtrl.処理日付))
+            .Xml納品日付 = fncMake1Line(gudt項目Data(KeyCtrl.納品日付))
+            .Xml伝票番号 = fncMake1Line(gudt項目Data(KeyCtrl.伝票番号))
         End With
         xs.Serialize(sw, mXml画面定義)
 
@@ -434,31 +434,31 @@ Partial Public Class frmYA0209
     Private Sub sub処理区分Fkey設定(ByVal enmMode As 処理Mode)
         Select Case enmMode
             Case 処理Mode.新規
-                mblnFkeyUse(1) = False                   'F1 ::終了
-                mblnFkeyUse(3) = True                    'F3 ::クリア
-                mblnFkeyUse(5) = False                   'F5 ::表示
-                mblnFkeyUse(6) = False                   'F7 ::新規
-                mblnFkeyUse(7) = False                   'F8 ::変更
-                mblnFkeyUse(8) = False                   'F9 ::削除
-                mblnFkeyUse(9) = False                   'F10::検索
-                mblnFkeyUse(11) = False                  'F11::伝票検索
-                mblnFkeyUse(12) = True                   'F12::実行
-                mblnFkeyUse(13) = False                  'F5 ::マスタ検索
-                mblnFkeyUse(17) = False                  'F17::設定
+                mblnFkeyUse(F終了) = False
+                mblnFkeyUse(F中止) = True
+                mblnFkeyUse(Fフリー) = False
+                mblnFkeyUse(F新規) = False
+                mblnFkeyUse(F変更) = False
+                mblnFkeyUse(F削除) = False
+                mblnFkeyUse(F印刷) = False
+                mblnFkeyUse(F検索) = False
+                mblnFkeyUse(F実行) = True
+                mblnFkeyUse(F担当) = False
+                mblnFkeyUse(F設定) = False
 
 
             Case 処理Mode.変更, 処理Mode.削除
-                mblnFkeyUse(1) = False                   'F1 ::終了
-                mblnFkeyUse(3) = True                    'F3 ::クリア
-                mblnFkeyUse(5) = False                   'F5 ::表示
-                mblnFkeyUse(6) = False                   'F7 ::新規
-                mblnFkeyUse(7) = False                   'F8 ::変更
-                mblnFkeyUse(8) = False                   'F9 ::削除
-                mblnFkeyUse(9) = False                   'F10::検索
-                mblnFkeyUse(11) = False                  'F11::伝票検索
-                mblnFkeyUse(12) = True                   'F12::実行
-                mblnFkeyUse(13) = False                  'F5 ::マスタ検索
-                mblnFkeyUse(17) = False                  'F17::設定
+                mblnFkeyUse(F終了) = False
+                mblnFkeyUse(F中止) = True
+                mblnFkeyUse(Fフリー) = False
+                mblnFkeyUse(F新規) = False
+                mblnFkeyUse(F変更) = False
+                mblnFkeyUse(F削除) = False
+                mblnFkeyUse(F印刷) = False
+                mblnFkeyUse(F検索) = False
+                mblnFkeyUse(F実行) = True
+                mblnFkeyUse(F担当) = False
+                mblnFkeyUse(F設定) = False
 
         End Select
 
@@ -531,7 +531,7 @@ Partial Public Class frmYA0209
 
         With gobjSName
             .mintKaisya = gintIni会社
-            .mintFromMain = 700
+            .mintFromMain = C_OFSET_PATERN
             .mintToMain = 799
         End With
 
@@ -567,7 +567,7 @@ Partial Public Class frmYA0209
 
         '100521
         '起動時の処理店舗、部門の入力制御
-        If gintIni処理店舗 <> 99999 Then
+        If gintIni処理店舗 <> C_本部店舗 Then
             '初期処理店舗を設定
             Me.txtTenpo.Text = gintIni処理店舗.ToString
             Me.txtTenpo.Enabled = False
@@ -597,7 +597,7 @@ Partial Public Class frmYA0209
 
         ' This pushes every flag to the panel and redraws it, so it must be called after any
         ' change to mblnFkeyUse.
-        For intI = 1 To 24
+        For intI = 1 To C_MAX_Fkey
             CntFP.mcntFPintF_FUNC(intI) = mblnFkeyUse(intI)
         Next
 
@@ -644,7 +644,7 @@ Partial Public Class frmYA0209
 
             With Me
                 If .pnlKey.Enabled = False Then .pnlKey.Enabled = True
-                If gintIni処理店舗 = 99999 Then
+                If gintIni処理店舗 = C_本部店舗 Then
                     If .txtTenpo.Enabled = False Then .txtTenpo.Enabled = True
                     If .cboTenpo.Enabled = False Then .cboTenpo.Enabled = True
                 End If
@@ -660,23 +660,23 @@ Partial Public Class frmYA0209
             End With
 
             ' After a reset, Execute (F12) stays off until a mode key enables it.
-            mblnFkeyUse(1) = True               'F1 ::終了
-            mblnFkeyUse(3) = True               'F3 ::クリア
-            mblnFkeyUse(6) = True               'F7 ::新規
-            mblnFkeyUse(7) = True               'F8 ::変更
-            mblnFkeyUse(8) = True               'F9 ::削除
-            mblnFkeyUse(9) = False              'F10::検索
+            mblnFkeyUse(F終了) = True
+            mblnFkeyUse(F中止) = True
+            mblnFkeyUse(F新規) = True
+            mblnFkeyUse(F変更) = True
+            mblnFkeyUse(F削除) = True
+            mblnFkeyUse(F印刷) = False
             If genmMode = 処理Mode.新規 Then
-                mblnFkeyUse(11) = False         'F11::伝票検索
+                mblnFkeyUse(F検索) = False
             Else
-                mblnFkeyUse(11) = True          'F11::伝票検索
+                mblnFkeyUse(F検索) = True
             End If
-            mblnFkeyUse(12) = False             'F12::実行
-            mblnFkeyUse(13) = True              'F5 ::マスタ検索
+            mblnFkeyUse(F実行) = False
+            mblnFkeyUse(F担当) = True
             ' The settings key (F17) is never offered in ASP mode.
-            mblnFkeyUse(17) = Not Me.mblnModeASP    'F17::設定
+            mblnFkeyUse(F設定) = Not Me.mblnModeASP
 
-            mblnFkeyUse(5) = False             'F5 ::表示
+            mblnFkeyUse(Fフリー) = False
             Call subFkey_Function()
 
             '配列クリア
@@ -687,8 +687,8 @@ Partial Public Class frmYA0209
 
             ' ReDim without Preserve discards all line data. It leaves 6 elements and 11 by 6
             ' sub-elements, and the lines of the next slip are numbered from 1 again.
-            ReDim gudtMeisai(5)
-            ReDim gudtMeisaiSub(10, 5)
+            ReDim gudtMeisai(C_SIZE_INIT)
+            ReDim gudtMeisaiSub(C_MAX_SUB, C_SIZE_INIT)
             gintLastMGYO = 0
 
         End If

@@ -221,18 +221,18 @@ Partial Public Class frmYA0209
 			
 			' Indexes 2 to 13 match the gudt項目Data slots filled from the XML, so one number ties a
 			' definition to its control. mctrlKey must already hold at least 14 elements.
-			mctrlKey(2) = .cboKUBUN
-			mctrlKey(3) = .chkItaku
-			mctrlKey(4) = .chkPrint
-			mctrlKey(5) = .txtTenpo
-			mctrlKey(6) = .txtSiire
-			mctrlKey(7) = .txtBland
-			mctrlKey(8) = .txtBiko
-			mctrlKey(9) = .txtTanto
-			mctrlKey(10) = .txt掛率
-			mctrlKey(11) = .txtSDate
-			mctrlKey(12) = .txtNDate
-			mctrlKey(13) = .txtDenp
+			mctrlKey(KeyCtrl.区分) = .cboKUBUN
+			mctrlKey(KeyCtrl.委託仕入) = .chkItaku
+			mctrlKey(KeyCtrl.伝票印刷) = .chkPrint
+			mctrlKey(KeyCtrl.店舗) = .txtTenpo
+			mctrlKey(KeyCtrl.仕入先) = .txtSiire
+			mctrlKey(KeyCtrl.ブランド) = .txtBland
+			mctrlKey(KeyCtrl.備考) = .txtBiko
+			mctrlKey(KeyCtrl.担当者) = .txtTanto
+			mctrlKey(KeyCtrl.掛率) = .txt掛率
+			mctrlKey(KeyCtrl.処理日付) = .txtSDate
+			mctrlKey(KeyCtrl.納品日付) = .txtNDate
+			mctrlKey(KeyCtrl.伝票番号) = .txtDenp
 			
 		End With
 		
@@ -251,78 +251,78 @@ Partial Public Class frmYA0209
 			.mcntFP_Init()
 			
 			.mcntFPintF_FUNC(0) = True '//終了キー必ず使用
-			.mcntFPintF_FUNC(1) = True
+			.mcntFPintF_FUNC(F終了) = True
 			
-			.mcntFPstrL_NAME(1) = "F1"
-			.mcntFPstrB_NAME(1) = "終了"
+			.mcntFPstrL_NAME(F終了) = "F1"
+			.mcntFPstrB_NAME(F終了) = "終了"
 			
-			.mcntFPcolBColor(1) = Color.LightCoral '薄いピンク
-			.mcntFPcolFColor(1) = Color.Black
+			.mcntFPcolBColor(F終了) = Color.LightCoral '薄いピンク
+			.mcntFPcolFColor(F終了) = Color.Black
 			
-			.mcntFPintF_FUNC(3) = False
-			.mcntFPstrL_NAME(3) = "F3"
-			.mcntFPstrB_NAME(3) = "中止"
+			.mcntFPintF_FUNC(F中止) = False
+			.mcntFPstrL_NAME(F中止) = "F3"
+			.mcntFPstrB_NAME(F中止) = "中止"
 			
-			.mcntFPcolBColor(3) = Color.LightPink 'special
-			.mcntFPcolFColor(3) = Color.Red
+			.mcntFPcolBColor(F中止) = Color.LightPink 'special
+			.mcntFPcolFColor(F中止) = Color.Red
 			
-			.mcntFPintF_FUNC(5) = False
-			.mcntFPstrL_NAME(5) = "F5"
-			.mcntFPstrB_NAME(5) = "EOS仕入"
-			.mcntFPcolBColor(5) = gcolBフリー
-			.mcntFPcolFColor(5) = gcolFフリー
+			.mcntFPintF_FUNC(Fフリー) = False
+			.mcntFPstrL_NAME(Fフリー) = "F5"
+			.mcntFPstrB_NAME(Fフリー) = "EOS仕入"
+			.mcntFPcolBColor(Fフリー) = gcolBフリー
+			.mcntFPcolFColor(Fフリー) = gcolFフリー
 			
-			.mcntFPintF_FUNC(6) = False
-			.mcntFPstrL_NAME(6) = "F6"
-			.mcntFPstrB_NAME(6) = "新規"
-			.mcntFPcolBColor(6) = gcolB新規
-			.mcntFPcolFColor(6) = gcolF新規
+			.mcntFPintF_FUNC(F新規) = False
+			.mcntFPstrL_NAME(F新規) = "F6"
+			.mcntFPstrB_NAME(F新規) = "新規"
+			.mcntFPcolBColor(F新規) = gcolB新規
+			.mcntFPcolFColor(F新規) = gcolF新規
 			
-			.mcntFPintF_FUNC(7) = False
-			.mcntFPstrL_NAME(7) = "F7"
-			.mcntFPstrB_NAME(7) = "変更"
-			.mcntFPcolBColor(7) = gcolB変更
-			.mcntFPcolFColor(7) = gcolF変更
+			.mcntFPintF_FUNC(F変更) = False
+			.mcntFPstrL_NAME(F変更) = "F7"
+			.mcntFPstrB_NAME(F変更) = "変更"
+			.mcntFPcolBColor(F変更) = gcolB変更
+			.mcntFPcolFColor(F変更) = gcolF変更
 			
-			.mcntFPintF_FUNC(8) = False
-			.mcntFPstrL_NAME(8) = "F8"
-			.mcntFPstrB_NAME(8) = "削除"
-			.mcntFPcolBColor(8) = gcolB削除
-			.mcntFPcolFColor(8) = gcolF削除
+			.mcntFPintF_FUNC(F削除) = False
+			.mcntFPstrL_NAME(F削除) = "F8"
+			.mcntFPstrB_NAME(F削除) = "削除"
+			.mcntFPcolBColor(F削除) = gcolB削除
+			.mcntFPcolFColor(F削除) = gcolF削除
 			
-			.mcntFPintF_FUNC(9) = False
-			.mcntFPstrL_NAME(9) = "F9"
-			.mcntFPstrB_NAME(9) = "印刷"
-			.mcntFPcolBColor(9) = gcolB印字
-			.mcntFPcolFColor(9) = gcolF印字
+			.mcntFPintF_FUNC(F印刷) = False
+			.mcntFPstrL_NAME(F印刷) = "F9"
+			.mcntFPstrB_NAME(F印刷) = "印刷"
+			.mcntFPcolBColor(F印刷) = gcolB印字
+			.mcntFPcolFColor(F印刷) = gcolF印字
 			
-			.mcntFPintF_FUNC(11) = False
-			.mcntFPstrL_NAME(11) = "F11"
-			.mcntFPstrB_NAME(11) = "検索"
+			.mcntFPintF_FUNC(F検索) = False
+			.mcntFPstrL_NAME(F検索) = "F11"
+			.mcntFPstrB_NAME(F検索) = "検索"
 			
-			.mcntFPcolBColor(11) = Color.LightGray
-			.mcntFPcolFColor(11) = Color.Black
+			.mcntFPcolBColor(F検索) = Color.LightGray
+			.mcntFPcolFColor(F検索) = Color.Black
 			
-			.mcntFPintF_FUNC(12) = False
-			.mcntFPstrL_NAME(12) = "F12"
-			.mcntFPstrB_NAME(12) = "実行"
-			.mcntFPcolBColor(12) = Color.WhiteSmoke 'special
-			.mcntFPcolFColor(12) = Color.DarkGreen
+			.mcntFPintF_FUNC(F実行) = False
+			.mcntFPstrL_NAME(F実行) = "F12"
+			.mcntFPstrB_NAME(F実行) = "実行"
+			.mcntFPcolBColor(F実行) = Color.WhiteSmoke 'special
+			.mcntFPcolFColor(F実行) = Color.DarkGreen
 			
-			.mcntFPintF_FUNC(13) = True
-			.mcntFPstrL_NAME(13) = "F1 "
-			.mcntFPstrB_NAME(13) = "担当者"
-			.mcntFPcolBColor(13) = Color.LightGray
-			.mcntFPcolFColor(13) = Color.Black
+			.mcntFPintF_FUNC(F担当) = True
+			.mcntFPstrL_NAME(F担当) = "F1 "
+			.mcntFPstrB_NAME(F担当) = "担当者"
+			.mcntFPcolBColor(F担当) = Color.LightGray
+			.mcntFPcolFColor(F担当) = Color.Black
 			
-			.mcntFPintF_FUNC(17) = True
-			.mcntFPstrL_NAME(17) = "F5 "
-			.mcntFPstrB_NAME(17) = "設定"
-			.mcntFPcolBColor(17) = Color.LightGray
-			.mcntFPcolFColor(17) = Color.Black
+			.mcntFPintF_FUNC(F設定) = True
+			.mcntFPstrL_NAME(F設定) = "F5 "
+			.mcntFPstrB_NAME(F設定) = "設定"
+			.mcntFPcolBColor(F設定) = Color.LightGray
+			.mcntFPcolFColor(F設定) = Color.Black
 			
 			' blnFkeyUse needs indexes 1 to 24; index 0 is not copied.
-			For intI = 1 To 24
+			For intI = 1 To C_MAX_Fkey
 				blnFkeyUse(intI) = .mcntFPintF_FUNC(intI)
 			Next
 		End With
@@ -431,29 +431,29 @@ Partial Public Class frmYA0209
 		
 		'header 部
 		strData = Split(mXml画面定義.Xml区分, ",")
-		sub各項目定義変換処理((strData), 2)
+		sub各項目定義変換処理(strData, KeyCtrl.区分)
 		strData = Split(mXml画面定義.Xml委託仕入, ",")
-		sub各項目定義変換処理((strData), 3)
+		sub各項目定義変換処理(strData, KeyCtrl.委託仕入)
 		strData = Split(mXml画面定義.Xml伝票印刷, ",")
-		sub各項目定義変換処理((strData), 4)
+		sub各項目定義変換処理(strData, KeyCtrl.伝票印刷)
 		strData = Split(mXml画面定義.Xml店舗, ",")
-		sub各項目定義変換処理((strData), 5)
+		sub各項目定義変換処理(strData, KeyCtrl.店舗)
 		strData = Split(mXml画面定義.Xml仕入先, ",")
-		sub各項目定義変換処理((strData), 6)
+		sub各項目定義変換処理(strData, KeyCtrl.仕入先)
 		strData = Split(mXml画面定義.Xmlブランド, ",")
-		sub各項目定義変換処理((strData), 7)
+		sub各項目定義変換処理(strData, KeyCtrl.ブランド)
 		strData = Split(mXml画面定義.Xml備考, ",")
-		sub各項目定義変換処理((strData), 8)
+		sub各項目定義変換処理(strData, KeyCtrl.備考)
 		strData = Split(mXml画面定義.Xml担当者, ",")
-		sub各項目定義変換処理((strData), 9)
+		sub各項目定義変換処理(strData, KeyCtrl.担当者)
 		strData = Split(mXml画面定義.Xml掛率, ",")
-		sub各項目定義変換処理((strData), 10)
+		sub各項目定義変換処理(strData, KeyCtrl.掛率)
 		strData = Split(mXml画面定義.Xml処理日付, ",")
-		sub各項目定義変換処理((strData), 11)
+		sub各項目定義変換処理(strData, KeyCtrl.処理日付)
 		strData = Split(mXml画面定義.Xml納品日付, ",")
-		sub各項目定義変換処理((strData), 12)
+		sub各項目定義変換処理(strData, KeyCtrl.納品日付)
 		strData = Split(mXml画面定義.Xml伝票番号, ",")
-		sub各項目定義変換処理((strData), 13)
+		sub各項目定義変換処理(strData, KeyCtrl.伝票番号)
 	End Sub
 	
 	''' <summary>
@@ -487,18 +487,18 @@ Partial Public Class frmYA0209
 		'  戻値：
 		'------------------------------------------------------------------------------
 		With Me
-			subSet画面項目属性(2, .lbl区分, .cboKUBUN)
-			subSet画面項目属性(3, Nothing, .chkItaku)
-			subSet画面項目属性(4, Nothing, .chkPrint)
-			subSet画面項目属性(5, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
-			subSet画面項目属性(6, .lblSiireCD, .txtSiire, .lblSiireNM)
-			subSet画面項目属性(7, .lblBlandCD, .txtBland, .lblBlandNM)
-			subSet画面項目属性(8, .lblBiko, .txtBiko)
-			subSet画面項目属性(9, .lblTantoCD, .txtTanto, .lblTantoNM)
-			subSet画面項目属性(10, .lbl掛率, .txt掛率)
-			subSet画面項目属性(11, .lblSDate, .txtSDate)
-			subSet画面項目属性(12, .lblDDate, .txtNDate)
-			subSet画面項目属性(13, .lblDenp, .txtDenp)
+			subSet画面項目属性(KeyCtrl.区分, .lbl区分, .cboKUBUN)
+			subSet画面項目属性(KeyCtrl.委託仕入, Nothing, .chkItaku)
+			subSet画面項目属性(KeyCtrl.伝票印刷, Nothing, .chkPrint)
+			subSet画面項目属性(KeyCtrl.店舗, .lblTenpoCD, .txtTenpo, .lblTenpoNM)
+			subSet画面項目属性(KeyCtrl.仕入先, .lblSiireCD, .txtSiire, .lblSiireNM)
+			subSet画面項目属性(KeyCtrl.ブランド, .lblBlandCD, .txtBland, .lblBlandNM)
+			subSet画面項目属性(KeyCtrl.備考, .lblBiko, .txtBiko)
+			subSet画面項目属性(KeyCtrl.担当者, .lblTantoCD, .txtTanto, .lblTantoNM)
+			subSet画面項目属性(KeyCtrl.掛率, .lbl掛率, .txt掛率)
+			subSet画面項目属性(KeyCtrl.処理日付, .lblSDate, .txtSDate)
+			subSet画面項目属性(KeyCtrl.納品日付, .lblDDate, .txtNDate)
+			subSet画面項目属性(KeyCtrl.伝票番号, .lblDenp, .txtDenp)
 		End With
 	End Sub
 	
@@ -528,7 +528,7 @@ Partial Public Class frmYA0209
 				' value True.
 				NnsTxt.TabStop = .intTabStop
 				If lblコメント Is Nothing = False Then lblコメント.Visible = True
-				If intI = 6 Then lblSOUGAKU.Visible = True
+				If intI = KeyCtrl.仕入先 Then lblSOUGAKU.Visible = True
 			End If
 		End With
 	End Sub

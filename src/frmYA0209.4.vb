@@ -26,7 +26,7 @@ Partial Public Class frmYA0209
 
         txt入力後掛率.Text = "0"
 
-        For intCnt As Integer = 2 To 13
+        For intCnt As Integer = KeyCtrl.区分 To C_MAX_項目
 
             If gudt項目Data(intCnt).intInit > 0 Or bln初期化 Then
 
@@ -35,20 +35,20 @@ Partial Public Class frmYA0209
 
                 Select Case intCnt
 
-                    Case 2
+                    Case KeyCtrl.区分
                         cboKUBUN.SelectedIndex = CInt(gudt項目Data(intCnt).strNewSet)
 
-                    Case 3
+                    Case KeyCtrl.委託仕入
                         chkItaku.Checked = CBool(gudt項目Data(intCnt).strNewSet)
 
-                    Case 4
+                    Case KeyCtrl.伝票印刷
                         chkPrint.Checked = CBool(gudt項目Data(intCnt).strNewSet)
 
-                    Case 5
+                    Case KeyCtrl.店舗
 
                         ' 99999 means no processing store is fixed: the code and name show the
                         ' terminal's store.
-                        If gintIni処理店舗 <> 99999 Then
+                        If gintIni処理店舗 <> C_本部店舗 Then
 
                             mctrlKey(intCnt).Text = gintIni処理店舗.ToString
                             Me.lblTenpoNM.Text = fncGetNM_MyTable(gdtbTENPO, gintIni処理店舗)
@@ -61,22 +61,22 @@ Partial Public Class frmYA0209
                         End If
 
 
-                    Case 6
+                    Case KeyCtrl.仕入先
                         mctrlKey(intCnt).Text = gudt項目Data(intCnt).strNewSet
                         Me.lblSiireNM.Text = ""
                         Me.lblSOUGAKU.Text = ""
 
-                    Case 7
+                    Case KeyCtrl.ブランド
                         mctrlKey(intCnt).Text = gudt項目Data(intCnt).strNewSet
                         Me.lblBlandNM.Text = ""
 
-                    Case 9
+                    Case KeyCtrl.担当者
                         mctrlKey(intCnt).Text = glngIni担当者.ToString
                         Me.lblTantoNM.Text = fncGetNM_MyTable(gdtbTANTO, glngIni担当者)
 
                     ' For the two date fields strNewSet acts as a flag. Blank or 0 leaves the
                     ' field empty; any other number fills in today's date as yyyy/MM/dd.
-                    Case 11, 12
+                    Case KeyCtrl.処理日付, KeyCtrl.納品日付
                         If Trim(gudt項目Data(intCnt).strNewSet) = "" OrElse CInt(gudt項目Data(intCnt).strNewSet) = 0 Then
                             mctrlKey(intCnt).Text = ""
                         Else
@@ -103,14 +103,14 @@ Partial Public Class frmYA0209
     Private Sub subSetFocus_KeyControl()
 
         mblnChk_Cancel = True
-        For intCnt As Integer = 2 To 13
+        For intCnt As Integer = KeyCtrl.区分 To C_MAX_項目
 
             If gudt項目Data(intCnt).intFocus > 0 Then
 
                 If mctrlKey(intCnt).Enabled Then
                     mctrlKey(intCnt).Focus()
                 Else
-                    mctrlKey(6).Focus()
+                    mctrlKey(KeyCtrl.仕入先).Focus()
                 End If
 
                 mblnChk_Cancel = False
@@ -120,7 +120,7 @@ Partial Public Class frmYA0209
 
         Next
 
-        mctrlKey(2).Focus()
+        mctrlKey(KeyCtrl.区分).Focus()
         mblnChk_Cancel = False
 
     End Sub
@@ -134,10 +134,10 @@ Partial Public Class frmYA0209
         Dim strMsg As String = ""
         Dim intfocus As Integer
 
-        For intfocus = 5 To 13
-            If intfocus <> 8 AndAlso mctrlKey(intfocus).Text = "" Then
+        For intfocus = KeyCtrl.店舗 To C_MAX_項目
+            If intfocus <> KeyCtrl.備考 AndAlso mctrlKey(intfocus).Text = "" Then
 
-                If intfocus = 13 Then
+                If intfocus = KeyCtrl.伝票番号 Then
 
                     strMsg = "伝票番号の入力がありません"
 
@@ -145,25 +145,25 @@ Partial Public Class frmYA0209
 
                     Select Case intfocus
 
-                        Case 5
+                        Case KeyCtrl.店舗
                             strMsg = "店舗番号の入力がありません"
 
-                        Case 6
+                        Case KeyCtrl.仕入先
                             strMsg = "仕入先の入力がありません"
 
-                        Case 7
+                        Case KeyCtrl.ブランド
                             strMsg = "ブランドの入力がありません"
 
-                        Case 9
+                        Case KeyCtrl.担当者
                             strMsg = "担当者の入力がありません"
 
-                        Case 10
+                        Case KeyCtrl.掛率
                             strMsg = "掛率の入力がありません"
 
-                        Case 11
+                        Case KeyCtrl.処理日付
                             strMsg = "処理日の入力がありません"
 
-                        Case 12
+                        Case KeyCtrl.納品日付
                             strMsg = "納品日付の入力がありません"
 
                     End Select
@@ -182,31 +182,31 @@ Partial Public Class frmYA0209
             mctrlKey(intfocus).Focus()
             Return False
         Else
-            If "未登録" = fncGetNM_MyTable(gdtbTENPO, CInt(Me.txtTenpo.Text)) Then
+            If C_NM_NG = fncGetNM_MyTable(gdtbTENPO, CInt(Me.txtTenpo.Text)) Then
                 strMsg = "店舗番号の登録がありません"
-                intfocus = 5
+                intfocus = KeyCtrl.店舗
             End If
 
             ' Each lookup runs only while no earlier one has failed, so the message and focus
             ' always point to the first unregistered code.
             If strMsg = "" Then
-                If "未登録" = fncGetNM_MyTable(gdtbSIIRE, CInt(Me.txtSiire.Text)) Then
+                If C_NM_NG = fncGetNM_MyTable(gdtbSIIRE, CInt(Me.txtSiire.Text)) Then
                     strMsg = "仕入先の登録がありません"
-                    intfocus = 6
+                    intfocus = KeyCtrl.仕入先
                 End If
             End If
 
             If strMsg = "" Then
-                If "未登録" = fncGetNM_MyTable(gdtbMAKER, CInt(Me.txtBland.Text)) Then
+                If C_NM_NG = fncGetNM_MyTable(gdtbMAKER, CInt(Me.txtBland.Text)) Then
                     strMsg = "ブランドの登録がありません"
-                    intfocus = 7
+                    intfocus = KeyCtrl.ブランド
                 End If
             End If
 
             If strMsg = "" Then
-                If "未登録" = fncGetNM_MyTable(gdtbTANTO, CInt(Me.txtTanto.Text)) Then
+                If C_NM_NG = fncGetNM_MyTable(gdtbTANTO, CInt(Me.txtTanto.Text)) Then
                     strMsg = "担当者番号の登録がありません"
-                    intfocus = 9
+                    intfocus = KeyCtrl.担当者
                 End If
             End If
 
@@ -217,7 +217,7 @@ Partial Public Class frmYA0209
             Else
                 ' A slip number of 0 returns False with no message and no focus change, so the
                 ' caller gets no prompt for this case.
-                If CInt(Me.mctrlKey(13).Text.Trim) = 0 Then
+                If CInt(Me.mctrlKey(KeyCtrl.伝票番号).Text.Trim) = 0 Then
                     Return False
                 Else
                     Return True
@@ -235,27 +235,27 @@ Partial Public Class frmYA0209
     Private Function fncCheck_HeddaKey検索() As Boolean
         Dim strMsg As String = ""
         Dim intfocus As Integer
-        For intfocus = 5 To 13
-            If intfocus <> 8 AndAlso intfocus <> 12 AndAlso fncCheck_CLng(mctrlKey(intfocus).Text) = 0 Then
+        For intfocus = KeyCtrl.店舗 To C_MAX_項目
+            If intfocus <> KeyCtrl.備考 AndAlso intfocus <> KeyCtrl.納品日付 AndAlso fncCheck_CLng(mctrlKey(intfocus).Text) = 0 Then
                 Select Case intfocus
-                    Case 5
+                    Case KeyCtrl.店舗
                         strMsg = "店舗の入力がありません"
 
-                    Case 6
+                    Case KeyCtrl.仕入先
                         strMsg = "仕入先の入力がありません"
 
-                    Case 7
+                    Case KeyCtrl.ブランド
                         strMsg = "ブランドの入力がありません"
 
                     ' Staff and rate are optional when searching. Continue For moves on to the
                     ' next field without setting a message.
-                    Case 9, 10
+                    Case KeyCtrl.担当者, KeyCtrl.掛率
                         Continue For
 
-                    Case 11
+                    Case KeyCtrl.処理日付
                         strMsg = "処理日の入力がありません"
 
-                    Case 13
+                    Case KeyCtrl.伝票番号
                         strMsg = "伝票番号の入力がありません"
 
                 End Select

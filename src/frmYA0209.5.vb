@@ -261,7 +261,7 @@ Partial Public Class frmYA0209
         ' dimension because ReDim Preserve can resize only the last dimension.
         If gudtMeisai.Length <= mrsMEISAI.MaxMRows + 1 Then
             ReDim Preserve gudtMeisai(mrsMEISAI.MaxMRows + 5)
-            ReDim Preserve gudtMeisaiSub(10, mrsMEISAI.MaxMRows + 5)
+            ReDim Preserve gudtMeisaiSub(C_MAX_SUB, mrsMEISAI.MaxMRows + 5)
         End If
 
         '*****
@@ -336,7 +336,7 @@ Partial Public Class frmYA0209
                     intRET = CInt(Val(mrsMEISAI.ActiveCell.Text))
                     If intRET <> 0 Then 'COLOR_CD,NMにｾｯﾄ
                         '色ﾏｽﾀｰに登録がないときは NG -1 を Return
-                        If fncGetNM_MyTable(gdtbColor, intRET) = "未登録" Then
+                        If fncGetNM_MyTable(gdtbColor, intRET) = C_NM_NG Then
                             Return -1
                         End If
                     End If
@@ -367,7 +367,7 @@ Partial Public Class frmYA0209
                     ' old quantities belong to other sizes.
                     gudtMeisai(intGyou + 1).intSIZEPAT = intRET
                     gudtMeisai(intGyou + 1).decKOSU = 0
-                    For i = 1 To 10
+                    For i = 1 To C_MAX_SUB
                         gudtMeisaiSub(i, intGyou + 1).decKOSU = 0
                         mrsMEISAI(intGyou, i + 3, 1).Value = 0
                     Next
@@ -386,7 +386,7 @@ Partial Public Class frmYA0209
                 If gudtMeisaiSub(intRET, intGyou + 1).decKOSU <> decKOSU Then
                     gudtMeisaiSub(intRET, intGyou + 1).decKOSU = decKOSU
                     gudtMeisai(intGyou + 1).decKOSU = 0
-                    For i = 1 To 10
+                    For i = 1 To C_MAX_SUB
                         gudtMeisai(intGyou + 1).decKOSU += gudtMeisaiSub(i, intGyou + 1).decKOSU
                     Next
                 End If
@@ -406,7 +406,7 @@ Partial Public Class frmYA0209
                     Return 0
                 End If
 
-                If fncGetNM_MyTable(gdtb季節, mrsMEISAI.ActiveCell.Value) = "未登録" Then
+                If fncGetNM_MyTable(gdtb季節, mrsMEISAI.ActiveCell.Value) = C_NM_NG Then
                     Return -1
                 End If
                 gudtMeisai(intGyou + 1).intKISETU = intRET

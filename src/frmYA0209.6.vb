@@ -64,7 +64,7 @@ Partial Public Class frmYA0209
             '' カラーテーブルから色名称を取得
             strColor = fncGetNM_MyTable(gdtbColor, gudtMeisai(intMRow + 1).intCOLONO) 'カラー取得
             ' An unregistered colour is shown as a blank name. Example display: "  12:  ".
-            If "未登録" = strColor Then strColor = " "
+            If C_NM_NG = strColor Then strColor = " "
             mrsMEISAI.Item(intMRow, "COLOR").Value = gudtMeisai(intMRow + 1).intCOLONO.ToString.PadLeft(4) & ": " & strColor
             ' Only this single-line display writes the looked-up colour name back to the array.
             gudtMeisai(intMRow + 1).strCOLONAME = strColor
@@ -114,7 +114,7 @@ Partial Public Class frmYA0209
                 Else
                     '' カラーテーブルから色名称を取得
                     strColor = fncGetNM_MyTable(gdtbColor, .intCOLONO) 'カラー取得
-                    If "未登録" = strColor Then strColor = " "
+                    If C_NM_NG = strColor Then strColor = " "
                     mrsMEISAI.Item(iRow, "COLOR").Value = .intCOLONO.ToString.PadLeft(4) & ": " & strColor
                 End If
                 mrsMEISAI.Item(iRow, "SIZE").Value = .intSIZEPAT
@@ -124,7 +124,7 @@ Partial Public Class frmYA0209
 
                 fncCell_SIZE(iRow, .intSIZEPAT)
                 decKosu合計 = 0
-                For j = 1 To 10
+                For j = 1 To C_MAX_SUB
                     '小計の明細セット
                     i = gudtMeisaiSub(j, intMrsRow).intMPOS + 3
                     If 4 <= i And i <= 13 Then
@@ -218,7 +218,7 @@ Partial Public Class frmYA0209
                 ' Stored size patterns carry an offset of 700, removed here and added back in
                 ' fncToObjHacyFromMeisai. This edits gobjHACY.mudtM in place, so running it twice
                 ' on the same data subtracts 700 twice.
-                .mudtM(j).intSIZEPAT = .mudtM(j).intSIZEPAT - 700
+                .mudtM(j).intSIZEPAT = .mudtM(j).intSIZEPAT - C_OFSET_PATERN
                 ' Consecutive records with the same MGYO become one screen line, so records must
                 ' arrive grouped by MGYO. Example: MGYO 5,5,6 gives two lines.
                 If .mudtM(j).intMGYO <> intLastMgyo Then
@@ -228,7 +228,7 @@ Partial Public Class frmYA0209
                         ReDim Preserve gudtMeisai(gudtMeisai.Length + 5)
                         ' Both arrays grow together by six slots. Only the last dimension of a
                         ' ReDim Preserve may change, so the first dimension stays 10.
-                        ReDim Preserve gudtMeisaiSub(10, gudtMeisai.Length + 5)
+                        ReDim Preserve gudtMeisaiSub(C_MAX_SUB, gudtMeisai.Length + 5)
                     End If
 
                     ''配列コピー
@@ -259,7 +259,7 @@ Partial Public Class frmYA0209
                 i = .mudtM(j).intMPOS
                 ' Size positions must be 1 to 10. Any other value stops the load with -1 and
                 ' leaves the arrays partly filled.
-                If 0 < i And i <= 10 Then
+                If 0 < i And i <= C_MAX_SUB Then
                     With gudtMeisaiSub(i, intM_Max)
                         .lngJAN = gobjHACY.mudtM(j).lngJAN
                         .intGYO = gobjHACY.mudtM(j).intGYO
@@ -331,7 +331,7 @@ Partial Public Class frmYA0209
                     .intMGYO = gintLastMGYO
                 End If
                 blnHINBAN_Flag1 = False
-                For k = 1 To 10
+                For k = 1 To C_MAX_SUB
                     With gudtMeisaiSub(k, i)
                         ' Sizes with no quantity and no stored row number are not written. Saved
                         ' sizes are kept even at quantity zero.
@@ -392,7 +392,7 @@ Partial Public Class frmYA0209
                                 .strSIZENAME = fncTrimByteSize(gudtMeisaiSub(k, i).strSIZE_NM, WideLen)
                                 .intMPOS = k
                                 ' Restores the offset removed when loading.
-                                .intSIZEPAT = gudtMeisai(i).intSIZEPAT + 700
+                                .intSIZEPAT = gudtMeisai(i).intSIZEPAT + C_OFSET_PATERN
                                 .intchkDelete = gudtMeisai(i).intchkDelete
 
                                 If gblnNameEnable Then

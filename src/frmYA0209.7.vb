@@ -90,7 +90,7 @@ Partial Public Class frmYA0209
                 .decTEIKA = gobjHinban.mudtHINBAN(0).mdecTEIKA
                 ' Stored with 700 taken off; fncGetFirstSize adds it back, so master pattern 705
                 ' is kept as 5 and looked up as 705.
-                .intSIZEPAT = gobjHinban.mudtHINBAN(0).mintSIZEPAT - 700
+                .intSIZEPAT = gobjHinban.mudtHINBAN(0).mintSIZEPAT - C_OFSET_PATERN
 
             End With
             fncCheck_品番Table = 1
@@ -131,13 +131,13 @@ Partial Public Class frmYA0209
 
         ' Undoes the -700 applied when the row was filled. Rows.Find needs gdtbSIZE to have a
         ' one-column primary key.
-        keyVal(0) = intSIZEPAT + 700
+        keyVal(0) = intSIZEPAT + C_OFSET_PATERN
         drTarget = gdtbSIZE.Rows.Find(keyVal)
 
         Dim intLOOP As Integer
         If Not drTarget Is Nothing Then
 
-            For intLOOP = 1 To 10
+            For intLOOP = 1 To C_MAX_SUB
                 If CInt(drTarget("VALUE1_" & intLOOP.ToString)) > 0 Then
                     Return intLOOP
                 End If
@@ -283,7 +283,7 @@ Partial Public Class frmYA0209
                 ' In delete mode nothing happens until F12 is pressed, so focus goes to that key.
                 .mcntFPstrMsg = " F12実行で、この伝票を削除します。"
                 .cntsubFP_Disp(5)
-                .cntsubFP_Focus(12)
+                .cntsubFP_Focus(F実行)
 
             End With
         End If

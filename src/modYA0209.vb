@@ -114,7 +114,7 @@ Module modYA0209
     ''' The bounds are inclusive, giving 11 by 6 entries. The upper bounds match C_MAX_SUB and
     ''' C_SIZE_INIT.
     ''' </summary>
-    Public gudtMeisaiSub(10, 5) As MrsSub
+    Public gudtMeisaiSub(C_MAX_SUB, C_SIZE_INIT) As MrsSub
 
     Public gblnFlgGuidMsg残す As Boolean = False
 
