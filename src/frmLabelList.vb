@@ -11,20 +11,16 @@ Public Class frmLabelList
     End Sub
 
     Private Sub lbxLabel_KeyDown(sender As Object, e As KeyEventArgs) Handles lbxLabel.KeyDown
-        Dim strWK1 As String
         If e.KeyCode = Keys.Enter Then
-            strWK1 = Trim(lbxLabel.SelectedItem)
             ' Val reads only the leading number, so an item like "12 Shelf" yields 12; an item
             ' without leading digits yields 0.
-            gintOutLabel = Val(strWK1)
+            gintOutLabel = Val(Trim(lbxLabel.SelectedItem))
             Me.Close()
         End If
     End Sub
 
     Private Sub lbxLabel_DoubleClick(sender As Object, e As EventArgs) Handles lbxLabel.DoubleClick
-        Dim strWK1 As String
-        strWK1 = Trim(lbxLabel.SelectedItem)
-        gintOutLabel = Val(strWK1)
+        gintOutLabel = Val(Trim(lbxLabel.SelectedItem))
         Me.Close()
     End Sub
 End Class

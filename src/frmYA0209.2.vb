@@ -125,7 +125,7 @@ Partial Public Class frmYA0209
         Me.mblnModeASP = False
         Dim vi As System.Diagnostics.FileVersionInfo
         vi = System.Diagnostics.FileVersionInfo.GetVersionInfo(gstrAPL_PATH & "\clsCommDB.dll")
-        If CDbl(Val(vi.ProductVersion.Replace(".", ""))) >= 2050 Then
+        If Val(vi.ProductVersion.Replace(".", "")) >= 2050 Then
             If gobjCommDB.gintSYS_TYPE = 1 Then
                 Me.mblnModeASP = True
             End If

@@ -14,7 +14,6 @@ Partial Public Class frmYA0209
     ''' and 9 while mblnAction実行 is set.
     ''' </summary>
     Private Function fncCheck_品番Table(ByVal intMRow As Integer, ByVal strHINBAN As String) As Integer
-        Dim strWORK As String
         fncCheck_品番Table = 0
 
         ' The row counts as not found until the lookup succeeds, so an early exit still leaves
