@@ -146,9 +146,8 @@ Public Class frmYA0209_設定
 
     Private Sub frmYA0209_設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F12 Then
-            ' Keys.F1 is 112, so subtracting 111 turns F1..F12 into 1..12, the numbers F終了, F中止
-            ' and F実行 use.
-            Call Me.CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
+            ' F1..F12 become 1..12, the numbers F終了, F中止 and F実行 use.
+            Call Me.CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
         End If
     End Sub
 
