@@ -67,7 +67,7 @@ Partial Public Class frmYA0209
 
     ''' <summary>
     ''' Indexes run from 0 to 24, and only 1 to 24 are used. The array index is the key number
-    ''' passed by the panel, not the F-key label. For example, index 6 is F7 New.
+    ''' passed by the panel, named by the F-key constants. For example, F新規 (6) is the F6 key, 新規.
     ''' </summary>
     Private mblnFkeyUse(C_MAX_Fkey) As Boolean                       'Fキーの有効無効保持
 
@@ -234,7 +234,7 @@ Partial Public Class frmYA0209
                 mblnChk_Cancel = False
                 NnsExitCheckSh = True
                 mblnAction実行 = False
-            ' For F1, F3 and F5 master search, field exit checks are switched off, so these keys
+            ' For F1, F3 and Shift+F1 (staff search), field exit checks are switched off, so these keys
             ' work even when the current field holds invalid input.
             Case (F終了 = intI) Or (F中止 = intI) Or (F担当 = intI)
                 NnsExitCheckSh = False
